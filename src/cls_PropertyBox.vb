@@ -774,8 +774,8 @@ Public Class cls_PropertyBox
         Do While FileName <> ""
             ' The extension is cut when the last five characters are ".slay" in any case, so
             ' "Menu.SLAY" is listed as "Menu". Any other name is listed as returned.
-            If LCase(Right(FileName, 5)) = ".slay" Then
-                FileName = Left(FileName, Len(FileName) - 5)
+            If LCase(VB.Right(FileName, 5)) = ".slay" Then
+                FileName = VB.Left(FileName, Len(FileName) - 5)
             End If
             lvItems(0) = CStr(I)
             lvItems(1) = FileName
@@ -811,7 +811,7 @@ Public Class cls_PropertyBox
                     Item(1) = "Variabele"
                     ' A stored name starting with "@" is shown without it, so "@Min" appears as
                     ' "Min". EditBoxChanged adds the "@" again when a value is typed.
-                    If Left(LayoutColumn.Veldnaam, 1) = "@" Then
+                    If VB.Left(LayoutColumn.Veldnaam, 1) = "@" Then
                         Item(2) = Mid(LayoutColumn.Veldnaam, 2)
                     Else
                         Item(2) = LayoutColumn.Veldnaam
@@ -928,7 +928,7 @@ Public Class cls_PropertyBox
         For c As Integer = 1 To Layout_Velden_Count
             ' A name without "@" is a field of the base table. It is listed under BasisTabel, and
             ' its name fills both the field column and the variable column.
-            If Left(Layout_Velden(c).Veldnaam, 1) <> "@" Then
+            If VB.Left(Layout_Velden(c).Veldnaam, 1) <> "@" Then
                 If Layout_Globaal.BasisTabel = "Samenstelling" Then
                     lvItems(0) = CStr(c)
                     lvItems(1) = "Samenstelling"
@@ -1233,7 +1233,7 @@ Public Class cls_PropertyBox
                                         lvListSelector.Items.Add(liTemp)
                                         ' A stored "@" name selects its plain entry, so "@Min"
                                         ' selects "Min".
-                                        If Left(LayoutColumn.Veldnaam, 1) = "@" Then
+                                        If VB.Left(LayoutColumn.Veldnaam, 1) = "@" Then
                                             If LayoutColumn.Veldnaam = "@" & lvItems(i) Then
                                                 lvListSelector.ItemSelectAndFocus(i)
                                             End If
@@ -1253,7 +1253,7 @@ Public Class cls_PropertyBox
                                         lvSubItems(1) = lvItems(i)
                                         Dim liTemp As New ListViewItem(lvSubItems)
                                         lvListSelector.Items.Add(liTemp)
-                                        If Left(LayoutColumn.Veldnaam, 1) = "@" Then
+                                        If VB.Left(LayoutColumn.Veldnaam, 1) = "@" Then
                                             If LayoutColumn.Veldnaam = "@" & lvItems(i) Then
                                                 lvListSelector.ItemSelectAndFocus(i)
                                             End If
@@ -1320,7 +1320,7 @@ Public Class cls_PropertyBox
                                                 lvSubItems(1) = lvItems(i)
                                                 Dim liTemp As New ListViewItem(lvSubItems)
                                                 lvListSelector.Items.Add(liTemp)
-                                                If Left(LayoutColumn.Veldnaam, 1) = "@" Then
+                                                If VB.Left(LayoutColumn.Veldnaam, 1) = "@" Then
                                                     If LayoutColumn.Veldnaam = "@" & lvItems(i) Then
                                                         lvListSelector.ItemSelectAndFocus(i)
                                                     End If
@@ -1744,7 +1744,7 @@ Public Class cls_PropertyBox
                                             lvSubItems(1) = lvItems(i)
                                             Dim liTemp As New ListViewItem(lvSubItems)
                                             lvListSelector.Items.Add(liTemp)
-                                            If Left(LayoutDefinition.Veldnaam, 1) = "@" Then
+                                            If VB.Left(LayoutDefinition.Veldnaam, 1) = "@" Then
                                                 If LayoutDefinition.Veldnaam = "@" & lvItems(i) Then
                                                     lvListSelector.ItemSelectAndFocus(i)
                                                 End If
@@ -1764,7 +1764,7 @@ Public Class cls_PropertyBox
                                             lvSubItems(1) = lvItems(i)
                                             Dim liTemp As New ListViewItem(lvSubItems)
                                             lvListSelector.Items.Add(liTemp)
-                                            If Left(LayoutDefinition.Veldnaam, 1) = "@" Then
+                                            If VB.Left(LayoutDefinition.Veldnaam, 1) = "@" Then
                                                 If LayoutDefinition.Veldnaam = "@" & lvItems(i) Then
                                                     lvListSelector.ItemSelectAndFocus(i)
                                                 End If
@@ -1926,7 +1926,7 @@ Public Class cls_PropertyBox
                                         lvSubItems(1) = lvItems(i)
                                         Dim liTemp As New ListViewItem(lvSubItems)
                                         lvListSelector.Items.Add(liTemp)
-                                        If Left(LayoutDefinition.Veldnaam, 1) = "@" Then
+                                        If VB.Left(LayoutDefinition.Veldnaam, 1) = "@" Then
                                             If LayoutDefinition.Veldnaam = "@" & lvItems(i) Then
                                                 lvListSelector.ItemSelectAndFocus(i)
                                             End If
@@ -1946,7 +1946,7 @@ Public Class cls_PropertyBox
                                         lvSubItems(1) = lvItems(i)
                                         Dim liTemp As New ListViewItem(lvSubItems)
                                         lvListSelector.Items.Add(liTemp)
-                                        If Left(LayoutDefinition.Veldnaam, 1) = "@" Then
+                                        If VB.Left(LayoutDefinition.Veldnaam, 1) = "@" Then
                                             If LayoutDefinition.Veldnaam = "@" & lvItems(i) Then
                                                 lvListSelector.ItemSelectAndFocus(i)
                                             End If

@@ -272,9 +272,9 @@ Public Class frm_Rekenregels_Wijzigen
                 InMem_Rekenregels(i).Min = CDbl(Me.Lv_Rekenregels_Vertical.Items(2).SubItems(2).Text)
                 ' Any text starting with J or j counts as on, so "ja" and "Jawel" both give True.
                 ' Empty text or anything else gives False.
-                InMem_Rekenregels(i).UseMin = CBool(IIf(UCase(Left(Me.Lv_Rekenregels_Vertical.Items(3).SubItems(2).Text, 1)) = "J", True, False))
+                InMem_Rekenregels(i).UseMin = CBool(IIf(UCase(VB.Left(Me.Lv_Rekenregels_Vertical.Items(3).SubItems(2).Text, 1)) = "J", True, False))
                 InMem_Rekenregels(i).Max = CDbl(Me.Lv_Rekenregels_Vertical.Items(4).SubItems(2).Text)
-                InMem_Rekenregels(i).UseMax = CBool(IIf(UCase(Left(Me.Lv_Rekenregels_Vertical.Items(5).SubItems(2).Text, 1)) = "J", True, False))
+                InMem_Rekenregels(i).UseMax = CBool(IIf(UCase(VB.Left(Me.Lv_Rekenregels_Vertical.Items(5).SubItems(2).Text, 1)) = "J", True, False))
 
 
                 Exit For
@@ -286,12 +286,12 @@ Public Class frm_Rekenregels_Wijzigen
     ''' as SaveRecordRekenregel, so the shown text matches what will be saved.
     ''' </summary>
     Public Sub Calculeren()
-        If UCase(Left(Me.Lv_Rekenregels_Vertical.Items(3).SubItems(2).Text, 1)) = "J" Then
+        If UCase(VB.Left(Me.Lv_Rekenregels_Vertical.Items(3).SubItems(2).Text, 1)) = "J" Then
             Me.Lv_Rekenregels_Vertical.Items(3).SubItems(2).Text = "Ja"
         Else
             Me.Lv_Rekenregels_Vertical.Items(3).SubItems(2).Text = "Nee"
         End If
-        If UCase(Left(Me.Lv_Rekenregels_Vertical.Items(5).SubItems(2).Text, 1)) = "J" Then
+        If UCase(VB.Left(Me.Lv_Rekenregels_Vertical.Items(5).SubItems(2).Text, 1)) = "J" Then
             Me.Lv_Rekenregels_Vertical.Items(5).SubItems(2).Text = "Ja"
         Else
             Me.Lv_Rekenregels_Vertical.Items(5).SubItems(2).Text = "Nee"

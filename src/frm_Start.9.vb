@@ -27,7 +27,7 @@ Partial Public Class frm_Start
         Dim strHTML As String = ""
 
         Select Case CopyPasteAction
-            Case CopyPasteActions.uctl_lv_Samenstelling
+            Case CopyPasteActions.Samenstelling
                 ' The placeholders are exactly five characters wide, the same as the "00000"
                 ' numbers that replace them, so the byte offsets measured below stay valid after
                 ' replacement. An offset above 99999 would come out longer and shift everything
@@ -115,7 +115,7 @@ Partial Public Class frm_Start
 
             ' For this action all three strings stay empty, so an empty value is put on the
             ' clipboard.
-            Case CopyPasteActions.uctl_lv_Rekenregels
+            Case CopyPasteActions.Rekenregels
 
         End Select
 

@@ -38,7 +38,7 @@ Module mod_Encryption
         Dim k As Integer
         Dim r As String = s
         For k = 3 To Len(r) Step 12
-            Mid$(r, k, 1) = Chr$(Int((cHi - cLo + 1) * Rnd) + cLo)
+            Mid$(r, k, 1) = Chr(Int((cHi - cLo + 1) * Rnd) + cLo)
         Next
         Return r
     End Function

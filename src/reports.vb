@@ -1,6 +1,6 @@
 Option Explicit On
 
-Module mod_common
+Public Module mod_common
 
     Public Structure struc_Werkblad
         Dim BestandNaam As String
@@ -1102,7 +1102,8 @@ Module mod_common
 
             gsub_Nutrienten_AddTo_slow_writer(BlockScteenString)
 
-            If Not stoprun AndAlso Werkblad.NotifyDatabaseReady Then
+            ' Mono plays in the background and a missing file then ends the process past this Try.
+            If Not stoprun AndAlso Werkblad.NotifyDatabaseReady AndAlso IO.File.Exists(AudioDbReadyFile) Then
                 Try
                     My.Computer.Audio.Play(AudioDbReadyFile, AudioPlayMode.Background)
                 Catch ex As Exception
