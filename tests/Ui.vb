@@ -67,15 +67,9 @@ Public Module Ui
         Loop
     End Sub
 
-    Private ReadOnly StartFolder As String = Environment.CurrentDirectory
-
-    ''' <summary>A file of the checkout, found from the folder the tests were started in.</summary>
-    Public Function SourceFile(ByVal RelativePath As String) As String
-        Dim Folder As New IO.DirectoryInfo(StartFolder)
-        Do Until IO.File.Exists(IO.Path.Combine(Folder.FullName, RelativePath))
-            Folder = Folder.Parent
-        Loop
-        Return IO.Path.Combine(Folder.FullName, RelativePath)
+    ''' <summary>A file of the checkout this file was built from.</summary>
+    Public Function SourceFile(ByVal RelativePath As String, <Runtime.CompilerServices.CallerFilePath> Optional ByVal ThisFile As String = "") As String
+        Return IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(ThisFile)), RelativePath)
     End Function
 
     ' The program reads config.ini from the current folder under Mono; the database is built from the sample's SQL.
