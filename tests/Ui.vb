@@ -72,18 +72,26 @@ Public Module Ui
         Return IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(ThisFile)), RelativePath)
     End Function
 
+    ''' <summary>Builds the database file from the sample's SQL, then runs the extra SQL with its parameters.</summary>
+    Public Function BuildSampleDatabase(ByVal DbFile As String, ByVal ExtraSql As String, ByVal ParamArray Values() As Object) As String
+        Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & DbFile)
+            con.Open()
+            For Each Sql As String In {IO.File.ReadAllText(SourceFile("src/Data/nevo_sample.sql")), ExtraSql}.Where(Function(q) q <> "")
+                Using cmd As New Mono.Data.Sqlite.SqliteCommand(Sql, con)
+                    If Sql = ExtraSql Then Array.ForEach(Values, Sub(v) cmd.Parameters.AddWithValue(Nothing, v))
+                    cmd.ExecuteNonQuery()
+                End Using
+            Next
+        End Using
+        Return DbFile
+    End Function
+
     ' The program reads config.ini from the current folder under Mono; the database is built from the sample's SQL.
     Private Sub StartProgram()
         Dim WorkFolder As String = IO.Path.Combine(IO.Path.GetTempPath, "torvibex-tests-" & Process.GetCurrentProcess.Id)
         IO.Directory.CreateDirectory(WorkFolder)
         Environment.CurrentDirectory = WorkFolder
-        Dim DbFile As String = IO.Path.Combine(WorkFolder, "nevo_sample.db")
-        Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & DbFile)
-            con.Open()
-            Using cmd As New Mono.Data.Sqlite.SqliteCommand(IO.File.ReadAllText(SourceFile("src/Data/nevo_sample.sql")), con)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        Dim DbFile As String = BuildSampleDatabase(IO.Path.Combine(WorkFolder, "nevo_sample.db"), "")
         IO.File.WriteAllLines("config.ini", {"[NEVODatabase]", "ConnectionString=PROVIDER=Microsoft.Jet.OLEDB.4.0; Data Source=" & DbFile & ";"})
         TORVIBEX.My.MyProject.Forms.frm_Start.Show()
         Pump()
@@ -113,6 +121,14 @@ Public Module Jobs
             c.GetType.GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New KeyPressEventArgs(ChrW(13))})
         End If
     End Sub
+
+    ''' <summary>Answers the program's file dialog with this file, as a user typing its name and pressing Open.</summary>
+    Public Function PickFile(ByVal Path As String) As Action(Of Form)
+        Return Sub(f)
+                   f.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = Path
+                   f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+               End Sub
+    End Function
 
     ''' <summary>Starts a new, empty worksheet without a save prompt.</summary>
     Public Sub NewWorksheet()
