@@ -1703,12 +1703,12 @@ Public Class cls_LayoutDesigner
 
             ' The fragment end is taken before the closing BODY and HTML tags are added, so the
             ' fragment ends right after the table.
-            Dim GetFragmentEnd As Integer = HtmlCreated.Length
+            Dim GetFragmentEnd As Integer = Encoding.UTF8.GetByteCount(HtmlCreated)
 
 
             HtmlCreated = HtmlCreated & "</BODY></HTML>"
 
-            Dim GetHTMLEnd As Integer = HtmlCreated.Length
+            Dim GetHTMLEnd As Integer = Encoding.UTF8.GetByteCount(HtmlCreated)
 
             'Write Offset values
             HtmlCreated = Replace(HtmlCreated, "@@@@@", Format(StartHTML, "00000"))
@@ -1937,7 +1937,7 @@ Public Class cls_LayoutDesigner
         Dim ptr2 As Long
         ptr2 = InStrRev(strHTML, "</TR>")
 
-        If ptr2 = 0 Then Return False
+        If ptr2 < ptr1 Then Return False
 
         AfterProcessingHTML.HTMLBeforeProcessing = strHTML
         AfterProcessingHTML.HTMLBeforeRows = Left(strHTML, ptr1 - 1)

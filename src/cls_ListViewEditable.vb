@@ -426,9 +426,6 @@ Public Class cls_ListViewEditable
             e.SuppressKeyPress = True
             Exit Sub
         End If
-        ' A plain Enter is not shown to the hosts' KeyDown handlers (they suppress the keys they do
-        ' not list), so it reaches their KeyPress handlers, which act on it.
-        If e.KeyData = Keys.Enter Then Exit Sub
         MyBase.OnKeyDown(e)
     End Sub
 

@@ -2015,7 +2015,7 @@ Public Class cls_PropertyBox
             Select Case e.KeyCode
                 Case Keys.Right
                     e.Handled = True
-                    LvProperties = (gfunc_LV_Get_NextZeroSizeCol(LvProperties, CurrentColIndex))
+                    CurrentColIndex = (gfunc_LV_Get_NextZeroSizeCol(LvProperties, CurrentColIndex))
                     LvProperties.SetNav(CurrentColIndex)
                 Case Keys.Left
                     e.Handled = True

@@ -328,6 +328,8 @@ Public Class cls_ReportPrinter
         Dim yPositie As Single = 0
         Dim xPositie As Single = 0
         Dim ColSize As Integer = 0
+        ' Mono's printer graphics place text in points whatever the page unit: on paper, draw in points scaled to 1/100 inch.
+        If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not PrintController.IsPreview Then e.Graphics.PageUnit = GraphicsUnit.Point : e.Graphics.ScaleTransform(0.72, 0.72)
 
         Dim sd As SolidBrush = New SolidBrush(Color.LightGray)
         Dim hd As SolidBrush = New SolidBrush(Color.Silver)

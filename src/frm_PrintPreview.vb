@@ -140,6 +140,10 @@ Public Class frm_PrintPreview
         ' Disabled first so the tick runs once per RenderDocument call; the second render pass
         ' must not repeat on every interval.
         Me.tmr_2nd_Render_Pass.Enabled = False
+        ' Mono's preview control leaves its own controller on the document and keeps its pages when given a document;
+        ' each preview and print needs a fresh controller, a new document fresh pages.
+        Rpt.PrintController = New Printing.StandardPrintController
+        Print_Preview.InvalidatePreview()
         
         Select Case _ReportNumber
             Case 1
@@ -194,6 +198,7 @@ Public Class frm_PrintPreview
     End Sub
 
     Private Sub tool_print_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tool_print.Click
+        Rpt.PrintController = New Printing.StandardPrintController
         Rpt.Print()
         Me.Close()
     End Sub
@@ -234,6 +239,7 @@ Public Class frm_PrintPreview
         'toets enter
         If e.KeyChar = Chr(13) Then
             e.Handled = True
+            Rpt.PrintController = New Printing.StandardPrintController
             Rpt.Print()
             Me.Close()
         End If
@@ -244,6 +250,7 @@ Public Class frm_PrintPreview
         Me.BeginInvoke(New MethodInvoker(Sub()
                          If Me.PrintDialogCommon.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                              Rpt.PrinterSettings = Me.PrintDialogCommon.PrinterSettings
+                             Rpt.PrintController = New Printing.StandardPrintController
                              Rpt.Print()
                              Me.Close()
                          End If
@@ -253,13 +260,13 @@ Public Class frm_PrintPreview
     End Sub
 
     Private Sub tool_Next_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tool_Next.Click
-        ' Sends PageDown to the control with focus and relies on it to turn the page; nothing here
-        ' changes StartPage.
-        SendKeys.SendWait("{PGDN}")
+        ' Turns the page as PageDown does in the preview control (Mono's control takes no keys); the
+        ' control keeps StartPage within the pages.
+        Print_Preview.StartPage += 1
     End Sub
 
     Private Sub tool_Vorige_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tool_Vorige.Click
-        SendKeys.SendWait("{PGUP}")
+        If Print_Preview.StartPage > 0 Then Print_Preview.StartPage -= 1
     End Sub
 
     Private Sub tool_2Pages_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tool_2Pages.Click
@@ -305,6 +312,7 @@ Public Class frm_PrintPreview
 
         Print_Preview.StartPage = 0
         Print_Preview.Document = Rpt2
+        Print_Preview.InvalidatePreview()
         Print_Preview.Size = New Drawing.Size(Me.Width, Me.Height)
         Print_Preview.Show()
     End Sub

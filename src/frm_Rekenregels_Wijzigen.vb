@@ -275,6 +275,7 @@ Public Class frm_Rekenregels_Wijzigen
                 InMem_Rekenregels(i).UseMin = CBool(IIf(UCase(VB.Left(Me.Lv_Rekenregels_Vertical.Items(3).SubItems(2).Text, 1)) = "J", True, False))
                 InMem_Rekenregels(i).Max = CDbl(Me.Lv_Rekenregels_Vertical.Items(4).SubItems(2).Text)
                 InMem_Rekenregels(i).UseMax = CBool(IIf(UCase(VB.Left(Me.Lv_Rekenregels_Vertical.Items(5).SubItems(2).Text, 1)) = "J", True, False))
+                Werkblad.Gewijzigd = True
 
 
                 Exit For

@@ -69,10 +69,10 @@ Partial Public Class frm_Start
             ' the extension.
             If strLoadFilename <> "" Then
                 strTemp = strLoadFilename
-                strExt = LeftDeli(strTemp, ".")
+                strExt = IO.Path.ChangeExtension(strTemp, Nothing) : strTemp = Mid(IO.Path.GetExtension(strTemp), 2)
             Else
                 strTemp = OpenFileDialog1.FileName
-                strExt = LeftDeli(strTemp, ".")
+                strExt = IO.Path.ChangeExtension(strTemp, Nothing) : strTemp = Mid(IO.Path.GetExtension(strTemp), 2)
             End If
 
             ' Set up before the type switch. Only the .slwx branch passes bpass on to Decrypt.

@@ -69,10 +69,10 @@ Opnieuw:
         ' the extension and OrgFilename as the part before the dot.
         If strSaveAsFilename <> "" Then
             SaveAsFileNameName = strSaveAsFilename
-            OrgFilename = LeftDeli(SaveAsFileNameName, ".")
+            OrgFilename = IO.Path.ChangeExtension(SaveAsFileNameName, Nothing) : SaveAsFileNameName = Mid(IO.Path.GetExtension(SaveAsFileNameName), 2)
         Else
             SaveAsFileNameName = CD.FileName
-            OrgFilename = LeftDeli(SaveAsFileNameName, ".")
+            OrgFilename = IO.Path.ChangeExtension(SaveAsFileNameName, Nothing) : SaveAsFileNameName = Mid(IO.Path.GetExtension(SaveAsFileNameName), 2)
         End If
         Dim strVolKey As String
 
@@ -133,7 +133,7 @@ Opnieuw:
                         SamenvoegenStr3 = SamenvoegenStr3 & "Omschrijving=" & InMem_Rekenregels(i).Omschrijving & vbCrLf
                         ' A unit stored as "?g" is written as "microgr". All other units are
                         ' written unchanged.
-                        SamenvoegenStr3 = SamenvoegenStr3 & "Eenheid=" & IIf(InMem_Rekenregels(i).Eenheid = "?g", "microgr", InMem_Rekenregels(i).Eenheid) & vbCrLf
+                        SamenvoegenStr3 = SamenvoegenStr3 & "Eenheid=" & IIf(InMem_Rekenregels(i).Eenheid = "µg", "microgr", InMem_Rekenregels(i).Eenheid) & vbCrLf
                         ' With more than one composition row selected, every rule gets HvAna=0
                         ' instead of its stored value.
                         If uctl_lv_Samenstelling.SelectedItems.Count > 1 Then
@@ -165,14 +165,14 @@ Opnieuw:
                         SamenvoegenStr6 = SamenvoegenStr6 & "Width=" & uctl_lv_producten.Columns(i).Width & vbCrLf
                     Next
                     SamenvoegenStr6 = SamenvoegenStr6 & Chr(27)
-                    Dim SamenvoegenStr7 As String = "ProductenSelection(" & "1" & ")" & vbCrLf & "Selected=" & uctl_lv_producten.SelectedItems(0).Index & vbCrLf & Chr(27)
+                    Dim SamenvoegenStr7 As String = "ProductenSelection(" & "1" & ")" & vbCrLf & "Selected=" & If(uctl_lv_producten.SelectedItems.Count > 0, uctl_lv_producten.SelectedItems(0).Index, 0) & vbCrLf & Chr(27)
 
                     Dim SamenvoegenStr8 As String = "NutrientenColWidth" & "(" & uctl_Lv_Nutrienten.Columns.Count & ")" & vbCrLf
                     For i As Integer = 0 To uctl_Lv_Nutrienten.Columns.Count - 1
                         SamenvoegenStr8 = SamenvoegenStr8 & "Width=" & uctl_Lv_Nutrienten.Columns(i).Width & vbCrLf
                     Next
                     SamenvoegenStr8 = SamenvoegenStr8 & Chr(27)
-                    Dim SamenvoegenStr9 As String = "NutrientenSelection(" & "1" & ")" & vbCrLf & "Selected=" & uctl_Lv_Nutrienten.SelectedItems(0).Index & vbCrLf & Chr(27)
+                    Dim SamenvoegenStr9 As String = "NutrientenSelection(" & "1" & ")" & vbCrLf & "Selected=" & If(uctl_Lv_Nutrienten.SelectedItems.Count > 0, uctl_Lv_Nutrienten.SelectedItems(0).Index, 0) & vbCrLf & Chr(27)
 
                     ' This is the order the sections appear in the file, not the order they were
                     ' built in: header, composition, rules, composition widths, composition
@@ -241,7 +241,7 @@ Opnieuw:
                     For i As Integer = 1 To gint_Rekenregels_LaatsteRecord
                         SamenvoegenStr3 = SamenvoegenStr3 & "NutrientCode=" & InMem_Rekenregels(i).NutrientCode & vbCrLf
                         SamenvoegenStr3 = SamenvoegenStr3 & "Omschrijving=" & InMem_Rekenregels(i).Omschrijving & vbCrLf
-                        SamenvoegenStr3 = SamenvoegenStr3 & "Eenheid=" & IIf(InMem_Rekenregels(i).Eenheid = "?g", "microgr", InMem_Rekenregels(i).Eenheid) & vbCrLf
+                        SamenvoegenStr3 = SamenvoegenStr3 & "Eenheid=" & IIf(InMem_Rekenregels(i).Eenheid = "µg", "microgr", InMem_Rekenregels(i).Eenheid) & vbCrLf
                         If uctl_lv_Samenstelling.SelectedItems.Count > 1 Then
                             SamenvoegenStr3 = SamenvoegenStr3 & "HvAna=0" & vbCrLf      ' Rekenregel.HvAna
                         Else
@@ -271,14 +271,14 @@ Opnieuw:
                         SamenvoegenStr6 = SamenvoegenStr6 & "Width=" & uctl_lv_producten.Columns(i).Width & vbCrLf
                     Next
                     SamenvoegenStr6 = SamenvoegenStr6 & Chr(27)
-                    Dim SamenvoegenStr7 As String = "ProductenSelection(" & "1" & ")" & vbCrLf & "Selected=" & uctl_lv_producten.SelectedItems(0).Index & vbCrLf & Chr(27)
+                    Dim SamenvoegenStr7 As String = "ProductenSelection(" & "1" & ")" & vbCrLf & "Selected=" & If(uctl_lv_producten.SelectedItems.Count > 0, uctl_lv_producten.SelectedItems(0).Index, 0) & vbCrLf & Chr(27)
 
                     Dim SamenvoegenStr8 As String = "NutrientenColWidth" & "(" & uctl_Lv_Nutrienten.Columns.Count & ")" & vbCrLf
                     For i As Integer = 0 To uctl_Lv_Nutrienten.Columns.Count - 1
                         SamenvoegenStr8 = SamenvoegenStr8 & "Width=" & uctl_Lv_Nutrienten.Columns(i).Width & vbCrLf
                     Next
                     SamenvoegenStr8 = SamenvoegenStr8 & Chr(27)
-                    Dim SamenvoegenStr9 As String = "NutrientenSelection(" & "1" & ")" & vbCrLf & "Selected=" & uctl_Lv_Nutrienten.SelectedItems(0).Index & vbCrLf & Chr(27)
+                    Dim SamenvoegenStr9 As String = "NutrientenSelection(" & "1" & ")" & vbCrLf & "Selected=" & If(uctl_Lv_Nutrienten.SelectedItems.Count > 0, uctl_Lv_Nutrienten.SelectedItems(0).Index, 0) & vbCrLf & Chr(27)
 
                     Dim WerkBlad_File As String = Samenvoegen &
                                             SamenvoegenStr &

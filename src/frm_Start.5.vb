@@ -81,6 +81,11 @@ Partial Public Class frm_Start
             cmi_Samenstelling_Nee.Text = "Nee"
             cm_lv_Samenstelling_ContextMenu.MenuItems.Add(cmi_Samenstelling_Nee)
          End If
+         If iEditBoxSubItemIndex = 1 And uctl_lv_producten.SelectedItems.Count > 0 Then
+            'Product code: vervangen met het product dat in Producten geselecteerd is
+            cmi_Samenstelling_PasteProductCode.Text = "Vervangen met " & uctl_lv_producten.SelectedItems(0).SubItems(1).Text & ", " & uctl_lv_producten.SelectedItems(0).SubItems(2).Text
+            cm_lv_Samenstelling_ContextMenu.MenuItems.Add(cmi_Samenstelling_PasteProductCode)
+         End If
       Catch ex As Exception
 
       End Try
@@ -122,14 +127,21 @@ Partial Public Class frm_Start
 
       ' A product must be selected in the Producten list as well, because SelectedItems(0) there
       ' throws when it is empty.
-      strMsg = "Wilt u " & uctl_lv_Samenstelling.SelectedItems(0).SubItems(0).Text & ", " & uctl_lv_Samenstelling.SelectedItems(0).SubItems(1).Text & vbCrLf & vbCrLf
-      strMsg = strMsg & "vervangen met " & uctl_lv_producten.SelectedItems(0).SubItems(0).Text & ", " & uctl_lv_producten.SelectedItems(0).SubItems(1).Text & " ?"
+      strMsg = "Wilt u " & uctl_lv_Samenstelling.SelectedItems(0).SubItems(1).Text & ", " & uctl_lv_Samenstelling.SelectedItems(0).SubItems(2).Text & vbCrLf & vbCrLf
+      strMsg = strMsg & "vervangen met " & uctl_lv_producten.SelectedItems(0).SubItems(1).Text & ", " & uctl_lv_producten.SelectedItems(0).SubItems(2).Text & " ?"
 
       ' vbDefaultButton2 makes No the default, so pressing Enter keeps the old code.
       If MsgBox(strMsg, MsgBoxStyle.YesNo Or vbDefaultButton2, "Wijzigen productcode") = vbYes Then
 
-         uctl_lv_Samenstelling.Items(irow).SubItems(iCol).Text = uctl_lv_producten.SelectedItems(0).SubItems(0).Text & ""
+         ' The row's record takes the new code, then the list is rebuilt from the records.
+         For i As Integer = 1 To gint_Samenstelling_LaatsteRecord
+            If InMem_Samenstelling(i).ProductCode = uctl_lv_Samenstelling.Items(irow).SubItems(iCol).Text Then InMem_Samenstelling(i).ProductCode = uctl_lv_producten.SelectedItems(0).SubItems(1).Text
+         Next
+         uctl_lv_Samenstelling.Items(irow).SubItems(iCol).Text = uctl_lv_producten.SelectedItems(0).SubItems(1).Text & ""
          uctl_lv_Samenstelling.ActivateEditMode(iCol)
+         gsub_Samenstelling_PopulateLV(uctl_lv_Samenstelling)
+         gsub_Samenstelling_SelectRowOnProductCode(uctl_lv_Samenstelling, uctl_lv_producten.SelectedItems(0).SubItems(1).Text)
+         uctl_lv_Samenstelling.FireChange()
 
       End If
 
@@ -634,6 +646,7 @@ Partial Public Class frm_Start
             e.Handled = True
             e.KeyChar = ""
             gsub_Samenstelling_AddNewProduct_From_Producten_LV_Selection(uctl_lv_producten, uctl_lv_Samenstelling)
+            Werkblad.Gewijzigd = True
             tmr_Launch_Nutrienten_Repopulate.Enabled = True
             Application.DoEvents()
 
@@ -669,11 +682,11 @@ Partial Public Class frm_Start
             Case Keys.Space
                uctl_lv_producten.SetNav(indexSubItem)
 
-            ' Page and Home/End keys fall through without action, so the list handles them itself.
+            ' Page, Home/End and Enter fall through without action, so the list (and KeyPress) handles them.
             Case Keys.Prior
             Case Keys.Next
             Case Keys.End
-            Case Keys.Home
+            Case Keys.Home, Keys.Enter
 
             Case Keys.F2
                e.Handled = True

@@ -105,6 +105,7 @@ Partial Public Class frm_Start
                                     Exit For
                                 End If
                             Next i
+                            Werkblad.Gewijzigd = True
 
                         Case 9 'use max
                             If uctl_lv_Samenstelling.Items(md_nIndex).SubItems(CurCol).Text = "Ja" Then
@@ -118,6 +119,7 @@ Partial Public Class frm_Start
                                     Exit For
                                 End If
                             Next i
+                            Werkblad.Gewijzigd = True
 
                     End Select
 
@@ -126,8 +128,8 @@ Partial Public Class frm_Start
                 Case Keys.Escape
                     e.Handled = True
 
-                ' Paging keys are listed only so that they escape the Case Else suppression below.
-                Case Keys.Prior, Keys.Next, Keys.End, Keys.Home
+                ' Paging keys and Enter are listed only so that they escape the Case Else suppression below.
+                Case Keys.Prior, Keys.Next, Keys.End, Keys.Home, Keys.Enter
 
                 Case Else
                     ' Any key not listed is suppressed, so only the navigation, toggle, F2 and
@@ -453,6 +455,7 @@ Partial Public Class frm_Start
                                     Exit For
                                 End If
                             Next
+                            Werkblad.Gewijzigd = True
 
                         Case 6
                             If uctl_lv_Rekenregels.Items(md_nIndex).SubItems(CurCol).Text = "Ja" Then
@@ -466,9 +469,10 @@ Partial Public Class frm_Start
                                     Exit For
                                 End If
                             Next
+                            Werkblad.Gewijzigd = True
                     End Select
                     uctl_lv_Rekenregels.SetNav(CurCol)
-                Case Keys.Prior, Keys.Next, Keys.End, Keys.Home
+                Case Keys.Prior, Keys.Next, Keys.End, Keys.Home, Keys.Enter
 
                 Case Else
                     e.SuppressKeyPress = True

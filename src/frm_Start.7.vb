@@ -326,6 +326,8 @@ Partial Public Class frm_Start
                 End If
             End If
             If Antwoord = MsgBoxResult.Cancel Then Exit Sub
+            ' Answered here; the Closing handler would ask again.
+            If Antwoord = MsgBoxResult.No Then Werkblad.Gewijzigd = False
         End If
         Me.Close()
     End Sub

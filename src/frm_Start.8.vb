@@ -77,6 +77,7 @@ Partial Public Class frm_Start
 
             'Select
             gsub_Samenstelling_SelectRowOnProductCode(uctl_lv_Samenstelling, savedProduct)
+            Werkblad.Gewijzigd = True
 
         End If
 
@@ -115,6 +116,7 @@ Partial Public Class frm_Start
 
         'Select
         gsub_Samenstelling_SelectRowOnProductCode(uctl_lv_Samenstelling, sChosen)
+        Werkblad.Gewijzigd = True
 
     End Sub
 
@@ -274,6 +276,7 @@ Partial Public Class frm_Start
 
             'Launch Repopulate
             tmr_Launch_Nutrienten_Repopulate.Enabled = True
+            Werkblad.Gewijzigd = True
 
         End If
 
@@ -311,6 +314,7 @@ Partial Public Class frm_Start
 
         'Launch Repopulate
         tmr_Launch_Nutrienten_Repopulate.Enabled = True
+        Werkblad.Gewijzigd = True
 
     End Sub
 
@@ -959,11 +963,13 @@ Partial Public Class frm_Start
 #Region "Copy - CSV"
 
     Private Sub cm_KopierenTabel_CSV_Alles_Click(ByVal sender As System.Object, _
-                                                 ByVal e As System.EventArgs) Handles cm_KopierenTabel_CSV_Alles.Click
+                                                 ByVal e As System.EventArgs) Handles cm_KopierenTabel_CSV_Alles.Click, cm_KopierenTabel_Tekst_Alles.Click
+        CopyClipboardActions(True, If(sender Is cm_KopierenTabel_Tekst_Alles, 1, 2))
     End Sub
 
     Private Sub cm_KopierenTabel_CSV_zonder_Koppen_Click(ByVal sender As System.Object, _
-                                                        ByVal e As System.EventArgs) Handles cm_KopierenTabel_CSV_zonder_Koppen.Click
+                                                        ByVal e As System.EventArgs) Handles cm_KopierenTabel_CSV_zonder_Koppen.Click, cm_KopierenTabel_Tekst_zonder_Koppen.Click
+        CopyClipboardActions(False, If(sender Is cm_KopierenTabel_Tekst_zonder_Koppen, 1, 2))
     End Sub
 
     Private Sub cm_Kopieren_CSV_Aangepast_Click(ByVal sender As System.Object, _

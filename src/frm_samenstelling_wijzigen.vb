@@ -51,7 +51,7 @@ Public Class frm_Samenstelling_Wijzigen
                 For Each dr In gfunc_dt_get("productcodezoeken", ProductCodeQuery(m_CurrentEditedProductCode)).Rows
                     Lv_Samenstelling_Vertical.Items(1).SubItems(2).Text = dr(0)
                     Lv_Samenstelling_Vertical.Items(2).SubItems(2).Text = dr(1)
-                    Lv_Samenstelling_Vertical.Items(11).SubItems(2).Text = dr(2)
+                    Lv_Samenstelling_Vertical.Items(12).SubItems(2).Text = dr(2)
                     Exit For
                 Next
 
@@ -95,6 +95,7 @@ Public Class frm_Samenstelling_Wijzigen
                 InMem_Samenstelling(idx).Max = Lv_Samenstelling_Vertical.Items(8).SubItems(2).Text
                 InMem_Samenstelling(idx).UseMax = IIf(Lv_Samenstelling_Vertical.Items(9).SubItems(2).Text = "Ja", True, False)
                 InMem_Samenstelling(idx).HoeveelhedenOptimalisatie = Lv_Samenstelling_Vertical.Items(10).SubItems(2).Text
+                Werkblad.Gewijzigd = True
                 Exit For
             End If
         Next
@@ -315,7 +316,7 @@ Public Class frm_Samenstelling_Wijzigen
         For Each dr In gfunc_dt_get("productcodezoeken", ProductCodeQuery(Lv_Samenstelling_Vertical.Items(0).SubItems(2).Text)).Rows
             Lv_Samenstelling_Vertical.Items(1).SubItems(2).Text = dr(0)
             Lv_Samenstelling_Vertical.Items(2).SubItems(2).Text = dr(1)
-            Lv_Samenstelling_Vertical.Items(11).SubItems(2).Text = dr(2)
+            Lv_Samenstelling_Vertical.Items(12).SubItems(2).Text = dr(2)
             Return True
         Next
         Return False

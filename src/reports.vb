@@ -505,7 +505,7 @@ Public Module mod_common
         Dim UseMinS As String
         UseMinS = ""
 
-        Select Case LCase(gfunc_LV_GetFIrstSelectedSubitem(lv, LvCols.Samenstelling_UseMin))
+        Select Case LCase(lv.Items(iRowNo).SubItems(LvCols.Samenstelling_UseMin).Text)
             Case "j", "ja", "1", "-1", "y", "yes"
                 UseMinS = "Ja"
                 UseMin = True
@@ -517,7 +517,7 @@ Public Module mod_common
         Dim UseMaxS As String
         UseMaxS = ""
 
-        Select Case LCase(gfunc_LV_GetFIrstSelectedSubitem(lv, LvCols.Samenstelling_UseMax))
+        Select Case LCase(lv.Items(iRowNo).SubItems(LvCols.Samenstelling_UseMax).Text)
             Case "j", "ja", "1", "-1", "y", "yes"
                 UseMaxS = "Ja"
                 UseMax = True
@@ -2279,11 +2279,9 @@ Public Module mod_common
             End Try
 
             Try
-                If blnCollectDataInFile Then
-                    Shell(strFilePad & "solve.bat", AppWinStyle.NormalFocus, True, -1)
-                Else
-                    Shell(strFilePad & "solve.bat", AppWinStyle.Hide, True, -1)
-                End If
+                Dim LPSolver As Process = Process.Start(New ProcessStartInfo(strLPSolvePad & strName, "-s input.lp") With {.WorkingDirectory = strFilePad.Replace("\", System.IO.Path.DirectorySeparatorChar), .UseShellExecute = False, .RedirectStandardOutput = True})
+                System.IO.File.WriteAllText(strFilePad & "output.txt", LPSolver.StandardOutput.ReadToEnd())
+                LPSolver.WaitForExit()
             Catch ex As Exception
             End Try
 
@@ -2299,7 +2297,7 @@ Public Module mod_common
 
                 Dim strReadOutput As String
                 strReadOutput = ""
-                strReadOutput = System.IO.File.ReadAllText(strFilePad & "output.txt")
+                strReadOutput = Join(System.IO.File.ReadAllLines(strFilePad & "output.txt"), vbCrLf)
 
                 ' Als de output begint met "This problem is infeasible" of "unbounded", dan niet oplosbaar
 
@@ -2329,7 +2327,7 @@ Public Module mod_common
 
                     End If
 
-                    If stringValueObjective <> "0" Then
+                    If stringValueObjective <> "0" And stringValueObjective <> "" Then
 
                         StartPtr = InStr(strReadOutput, "Actual values of the variables:")
                         If StartPtr > 0 Then
@@ -2825,6 +2823,8 @@ OpenDatabase:
                 con.Open()
                 ini.WriteString("NEVODatabase", "ConnectionString", access_connection_string)
                 bNewDBOk = True
+                ' The query cache holds the old database's results.
+                QueryCacheLastRecord = 0
             Catch ex As Exception
                 ' Openen van de nieuwe database mislukt
                 MsgBox("De database kan niet worden geopend.", MsgBoxStyle.Critical, "Openen database")
@@ -3056,7 +3056,7 @@ OpenDatabase:
 
         Dim ini As IniFile = New IniFile(GetIniFolderName() + "config.ini")
 
-        f.WindowState = CInt(ini.GetString(frmID, Format(1, "000") & "WindowState", "0"))
+        f.WindowState = CInt(ini.GetString(frmID, Format(1, "000") & "WindowsState", "0"))
         f.Top = CInt(ini.GetString(frmID, Format(1, "000") & "Top", "100"))
         f.Left = CInt(ini.GetString(frmID, Format(1, "000") & "Left", "100"))
         f.Width = CInt(ini.GetString(frmID, Format(1, "000") & "Width", "1000"))

@@ -1,0 +1,117 @@
+' J11 worksheets, J12 printing, J22 kept column widths: the program's own load/save subs (called with a path, as
+' its handlers do after the file dialog), the print preview with the PDF printer, the configuration window.
+Public Class WorksheetTests
+
+    Private Shared Function Rows(ByVal lv As ListView, ParamArray ByVal Cols() As Integer) As String()
+        Return lv.Items.Cast(Of ListViewItem).Select(Function(i) String.Join("|", Cols.Select(Function(c) i.SubItems(c).Text))).ToArray
+    End Function
+
+    <Fact>
+    Public Sub SlwxSavedInADottedFolderOpensAfterNewWithTheSameWorksheet()
+        Ui.Run(Sub()
+                   Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
+                   Jobs.NewWorksheet()
+                   Jobs.AddProduct("101")
+                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "200")
+                   Jobs.AddProduct("107")
+                   For Each Code In {"PROT", "FOL"}
+                       f.uctl_Lv_Nutrienten.SelectedItems.Clear()
+                       f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Code).Selected = True
+                       f.tool_Regels_Add_Nutrient.PerformClick()
+                   Next
+                   Ui.DialogHandler = Sub(d)
+                                          Dim p = CType(d, frm_WerkbladProperties)
+                                          p.txtWerkblad_Oms1.Text = "Ontbijt"
+                                          p.txtWerkblad_Oms2.Text = "Week 3"
+                                          p.btnOk.PerformClick()
+                                      End Sub
+                   f.tool_Werkblad_Properties.PerformClick()
+                   Dim Samenstelling = Rows(f.uctl_lv_Samenstelling, 1, 2, 3, 4, 5)
+                   Dim Regels = Rows(f.uctl_lv_Rekenregels, 1, 2, 10)
+                   Dim Bestand = IO.Path.Combine(IO.Directory.CreateDirectory("werk.bladen").FullName, "ontbijt.slwx")
+
+                   f.BewarenWerkblad(Bestand, False)
+                   Assert.DoesNotContain("Samenstelling", IO.File.ReadAllText(Bestand))
+                   Jobs.NewWorksheet()
+                   Assert.Empty(f.uctl_lv_Samenstelling.Items)
+                   f.LadenWerkblad(Bestand)
+
+                   Assert.Equal({"101|Volkorenbrood|1|200.0|200.0", "107|Ei gekookt|1||"}, Rows(f.uctl_lv_Samenstelling, 1, 2, 3, 4, 5))
+                   Assert.Equal(Samenstelling, Rows(f.uctl_lv_Samenstelling, 1, 2, 3, 4, 5))
+                   Assert.Equal({"PROT|Eiwit|g", "FOL|Foliumzuur|µg"}, Rows(f.uctl_lv_Rekenregels, 1, 2, 10))
+                   Assert.Equal(Regels, Rows(f.uctl_lv_Rekenregels, 1, 2, 10))
+                   Assert.Equal({"Ontbijt", "Week 3", Bestand}, {Werkblad.Omschrijving, Werkblad.Omschrijving1, f.lblBestandNaam.Text})
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PlainSlwSaveIsRefusedUnderTheFreeLicence()
+        Ui.Run(Sub()
+                   Jobs.NewWorksheet()
+                   Jobs.AddProduct("104")
+                   Dim Geannuleerd As Boolean = False
+                   TORVIBEX.My.MyProject.Forms.frm_Start.BewarenWerkblad("appel.slw", False, Geannuleerd)
+                   Assert.StartsWith("Het uitvoer-filter dat u heeft gekozen is niet aanwezig", Ui.Messages.Last)
+                   Assert.True(Geannuleerd)
+                   Assert.False(IO.File.Exists("appel.slw"))
+               End Sub)
+    End Sub
+
+    ' The sample .slw selects Volkorenbrood (2 x 35 g) and Appel (150 g), not Bier pils; the preview's report is
+    ' printed to the PDF printer (cups-pdf writes it to ~/PDF) and read back with pdftotext.
+    <Fact>
+    Public Sub CompositionReportHoldsTheSelectedRowsAndTheirTotal()
+        Dim Blad As String = Nothing
+        Dim PdfFolder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim Started = Now.AddSeconds(-1)
+        Ui.Run(Sub()
+                   Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
+                   Jobs.NewWorksheet()
+                   Blad = IO.Path.GetFullPath("lunch.slw")
+                   IO.File.Copy(Ui.SourceFile("tests/Data/sample.slw"), Blad, True)
+                   f.LadenWerkblad(Blad)
+                   Dim Ticks As Integer = 0
+                   Ui.DialogHandler = Sub(d)
+                                          Ticks += 1
+                                          If d.Text = "Samenstelling voorbeeld" Then CType(d, frm_PrintPreview).tool_print.PerformClick()
+                                          If Ticks > 100 Then d.Close()
+                                      End Sub
+                   f.tool_Printen_Samenstelling.PerformClick()
+               End Sub)
+        Dim Text As String = Nothing
+        Dim Deadline = Now.AddSeconds(30)
+        Do While Text Is Nothing AndAlso Now < Deadline
+            Threading.Thread.Sleep(500)
+            For Each Pdf In If(IO.Directory.Exists(PdfFolder), IO.Directory.GetFiles(PdfFolder, "*.pdf"), {})
+                If IO.File.GetLastWriteTime(Pdf) < Started Then Continue For
+                Dim p = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                Dim t = p.StandardOutput.ReadToEnd()
+                If t.Contains(Blad) Then Text = t : IO.File.Delete(Pdf)
+            Next
+        Loop
+        Assert.NotNull(Text)
+        Assert.Matches("1 +101 ?Volkorenbrood +2 +35\.0 ?g +70\.0 ?g", Text)
+        Assert.Matches("2 +104 ?Appel +1 +150\.0 ?g +150\.0 ?g", Text)
+        Assert.Matches("Totaal ingevoerd gewicht : +220\.0 g", Text)
+        Assert.DoesNotContain("Bier", Text)
+    End Sub
+
+    <Fact>
+    Public Sub ConfigurationWindowKeepsAColumnWidth()
+        Ui.Run(Sub()
+                   Dim Breedte As Integer = 0
+                   Ui.DialogHandler = Sub(d)
+                                          CType(d, frm_Configuratie).uctl_lv_Config.Columns(1).Width = 217
+                                          d.Close()
+                                      End Sub
+                   TORVIBEX.My.MyProject.Forms.frm_Start.tool_settings.PerformClick()
+                   Ui.DialogHandler = Sub(d)
+                                          Breedte = CType(d, frm_Configuratie).uctl_lv_Config.Columns(1).Width
+                                          d.Close()
+                                      End Sub
+                   TORVIBEX.My.MyProject.Forms.frm_Start.tool_settings.PerformClick()
+                   Assert.Equal(217, Breedte)
+               End Sub)
+    End Sub
+
+End Class
