@@ -2,63 +2,18 @@
 ' driven through the handlers a user reaches on the sample database.
 Public Class CompositionTests
 
-    ''' <summary>Answers Yes to the message boxes shown while it is added.</summary>
-    Private Class YesFilter
-        Implements IMessageFilter
-        Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
-            For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType.Name = "MessageBoxForm").ToList
-                If f.DialogResult = DialogResult.None Then f.Controls.OfType(Of Button).First(Function(b) b.Text = "Yes").PerformClick()
-            Next
-            Return False
-        End Function
-    End Class
-
-    ''' <summary>
-    ''' Runs Trigger, which shows a modal dialog, and answers the dialog once with Handler, called from Ui's
-    ''' watcher; a failure in Handler closes the dialog and is thrown here.
-    ''' </summary>
+    ''' <summary>Runs Trigger, which shows a modal dialog, and answers the dialog with Handler.</summary>
     Private Shared Sub WithDialog(ByVal Handler As Action(Of Form), ByVal Trigger As Action)
-        Dim Done As Boolean = False
-        Dim Failure As Exception = Nothing
-        Ui.DialogHandler = Sub(f)
-                               If Done Then Exit Sub
-                               Done = True
-                               InWatcher = True
-                               Try
-                                   Handler(f)
-                               Catch ex As Exception
-                                   Failure = ex
-                                   f.Close()
-                               End Try
-                               InWatcher = False
-                           End Sub
+        Ui.AnswerEach(Handler)
         Trigger()
         Ui.DialogHandler = Nothing
-        If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
     End Sub
 
-    Private Shared InWatcher As Boolean
-
-    ''' <summary>
-    ''' Answers Yes to the message boxes Action shows. Ui's watcher closes message boxes (Cancel), but not while
-    ''' it is calling a dialog handler, so Action runs from one: the open dialog's, else a blank modal form's.
-    ''' </summary>
+    ''' <summary>Answers Yes to the message boxes Action shows.</summary>
     Private Shared Sub Yes(ByVal Action As Action)
-        If Not InWatcher Then
-            Dim Runner As New Form
-            WithDialog(Sub(f)
-                           Yes(Action)
-                           Runner.Close()
-                       End Sub, Sub() Runner.ShowDialog())
-            Exit Sub
-        End If
-        Dim Filter As New YesFilter
-        Application.AddMessageFilter(Filter)
-        Try
-            Action()
-        Finally
-            Application.RemoveMessageFilter(Filter)
-        End Try
+        Ui.Answer = "Yes"
+        Action()
+        Ui.Answer = Nothing
     End Sub
 
     Private Shared Sub Raise(ByVal c As Control, ByVal Method As String, ByVal e As EventArgs)
@@ -77,6 +32,7 @@ Public Class CompositionTests
     End Sub
 
     Private Shared Sub SelectCode(ByVal lv As cls_ListViewEditable, ByVal Code As String)
+        Jobs.NutrientsWritten()
         lv.ItemSelectAndFocus(lv.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Code).Index)
     End Sub
 
@@ -87,7 +43,7 @@ Public Class CompositionTests
     ''' <summary>The nutrients panel's input total for the selected composition rows (the panel button first).</summary>
     Private Shared Function Total(ByVal Nutrient As String) As Double
         Raise(TORVIBEX.My.MyProject.Forms.frm_Start.tool_Samenstelling, "OnClick", EventArgs.Empty)
-        Ui.Pump(1500)
+        Jobs.NutrientsWritten()
         Return CDbl(TORVIBEX.My.MyProject.Forms.frm_Start.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Nutrient).SubItems(4).Text)
     End Function
 
@@ -263,7 +219,6 @@ Public Class CompositionTests
                    Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "100")
                    SelectCode(f.uctl_lv_producten, "105")
                    Yes(Sub() MenuOnCell(f.uctl_lv_Samenstelling, 0, 1, "Vervangen met 105"))
-                   Console.WriteLine("MSGS: " & String.Join(" | ", Ui.Messages))
                    Assert.Equal("105", InMem_Samenstelling(1).ProductCode)
                    Assert.Equal(100.0, InMem_Samenstelling(1).HoeveelheidIngesteld)
                    Assert.Equal("Pindakaas", f.uctl_lv_Samenstelling.Items(0).SubItems(2).Text)

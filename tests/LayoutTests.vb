@@ -9,7 +9,7 @@ Public Class LayoutTests
         Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "200")
         Jobs.AddProduct("107")
         Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "50")
-        Ui.Pump(1500) ' the nutrient list is filled from its timer
+        Jobs.NutrientsWritten()
         For Each Code In {"PROT", "NA"}
             f.uctl_Lv_Nutrienten.ItemSelectAndFocus(f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Code).Index)
             f.tool_Regels_Add_Nutrient.PerformClick()

@@ -31,32 +31,11 @@ Public Class LicenceTests
         End Try
     End Sub
 
-    ' Answers each modal form once, on the form's own message loop (Ui's watcher then answers the dialogs it opens).
-    Private Shared Sub AnswerEach(ByVal Answer As Action(Of Form))
-        Dim Answered As New List(Of Form)
-        Ui.DialogHandler = Sub(d)
-                               If Answered.Contains(d) Then Return
-                               Answered.Add(d)
-                               d.BeginInvoke(Sub() Answer(d))
-                           End Sub
-    End Sub
-
-    ' Answers Yes to the program's question before it sends an order (Ui closes message boxes without an answer).
-    Private Class AnswerYes
-        Implements IMessageFilter
-        Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
-            For Each Box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None).ToList
-                Box.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Yes")?.PerformClick()
-            Next
-            Return False
-        End Function
-    End Class
-
     <Fact>
     Public Sub StartUpCheckWithAnAccountStaysEduFree()
         KeepAccount(Sub() Ui.Run(Sub()
                                      Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
-                                     AnswerEach(Sub(d)
+                                     Ui.AnswerEach(Sub(d)
                                                     Dim l = DirectCast(d, frm_License)
                                                     l.txtEmail.Text = Email
                                                     l.txtSleutel.Text = "ABCD-1234"
@@ -76,7 +55,7 @@ Public Class LicenceTests
         KeepAccount(Sub() Ui.Run(Sub()
                                      StoreUserLicense(Email, "ABCD-1234")
                                      Dim Seen As Integer = Ui.Messages.Count, History As String()() = Nothing
-                                     AnswerEach(Sub(d)
+                                     Ui.AnswerEach(Sub(d)
                                                     If TypeOf d Is frm_GetEmailForConfirmation Then
                                                         Dim c = DirectCast(d, frm_GetEmailForConfirmation)
                                                         c.txtEmail1.Text = Email
@@ -90,10 +69,9 @@ Public Class LicenceTests
                                                         Dim m = DirectCast(d, frm_Modules)
                                                         m.uctl_lv_Mods.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = "Printen").Selected = True
                                                         m.tool_Bestellen.PerformClick()
-                                                        Dim Yes As New AnswerYes
-                                                        Application.AddMessageFilter(Yes)
+                                                        Ui.Answer = "Yes"
                                                         m.tool_Afrekenen.PerformClick()
-                                                        Application.RemoveMessageFilter(Yes)
+                                                        Ui.Answer = Nothing
                                                         m.tool_Orderhist.PerformClick()
                                                         m.Close()
                                                     End If
@@ -111,7 +89,7 @@ Public Class LicenceTests
         Ui.Run(Sub()
                    Dim c = TORVIBEX.My.MyProject.Forms.frm_GetEmailForConfirmation, Seen As Integer = Ui.Messages.Count
                    c.SetEmail("", "")
-                   AnswerEach(Sub(d)
+                   Ui.AnswerEach(Sub(d)
                                   c.txtEmail.Text = Email
                                   c.txtEmail1.Text = "ander@example.org"
                                   c.txtPassword.Text = "geheim"

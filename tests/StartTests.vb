@@ -36,14 +36,15 @@ Public Class StartTests
                    Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "200")
                    Jobs.AddProduct("107")
                    Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "100")
+                   f.ActiveControl = f.uctl_lv_Samenstelling
                    For Each Item As ListViewItem In f.uctl_lv_Samenstelling.Items
                        Item.Selected = True
                    Next
-                   Ui.Pump(1500)
+                   Jobs.NutrientsWritten()
                    ' PROT: 200 g x 10 / 100 + 100 g x 6 / 50; NA: 200 x 400 / 100 + 100 x 70 / 50
-                   Dim Totals = f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.SubItems(1).Text, Function(i) CDbl(i.SubItems(4).Text))
-                   Assert.Equal(32.0, Totals("PROT"), 5)
-                   Assert.Equal(940.0, Totals("NA"), 5)
+                   Dim Totals = f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.SubItems(1).Text, Function(i) i.SubItems(4).Text)
+                   Assert.Equal(32.0, CDbl(Totals("PROT")), 5)
+                   Assert.Equal(940.0, CDbl(Totals("NA")), 5)
                    Assert.False(Totals.ContainsKey("ALC"))
                End Sub)
     End Sub

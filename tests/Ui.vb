@@ -8,8 +8,11 @@ Public Module Ui
     Private Host As Form
     Private ReadOnly Started As New Threading.ManualResetEvent(False)
     Public ReadOnly Messages As New List(Of String)
-    ''' <summary>Answers a modal form other than a message box; the default closes it.</summary>
+    ''' <summary>Answers a modal form other than a message box, at every tick it is open; the default closes it.</summary>
     Public DialogHandler As Action(Of Form)
+    ''' <summary>The button text a message box is answered with, such as "Yes"; Nothing closes it.</summary>
+    Public Answer As String
+    Private HandlerFailure As Exception
 
     Public Sub Run(ByVal Action As Action)
         SyncLock Started
@@ -23,14 +26,27 @@ Public Module Ui
             End If
         End SyncLock
         Dim Failure As Exception = Nothing
-        Host.Invoke(Sub()
-                        Try
-                            Action()
-                        Catch ex As Exception
-                            Failure = ex
-                        End Try
-                    End Sub)
+        Dim Finished As New Threading.ManualResetEvent(False)
+        Host.BeginInvoke(Sub()
+                             Try
+                                 Action()
+                             Catch ex As Exception
+                                 Failure = ex
+                             End Try
+                             Finished.Set()
+                         End Sub)
+        ' A dialog left open would stop all tests: after a minute the open dialogs are closed and the test fails.
+        Do Until Finished.WaitOne(60000)
+            Host.BeginInvoke(Sub()
+                                 Dim Open = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal).ToList
+                                 HandlerFailure = New TimeoutException("Still open: " & String.Join(", ", Open.Select(Function(f) f.GetType.Name)))
+                                 Open.ForEach(Sub(f) f.Close())
+                             End Sub)
+        Loop
         DialogHandler = Nothing
+        Answer = Nothing
+        If Failure Is Nothing Then Failure = HandlerFailure
+        HandlerFailure = Nothing
         If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
     End Sub
 
@@ -49,13 +65,39 @@ Public Module Ui
             If Not f.Modal Then Continue For
             If f.GetType.Name = "MessageBoxForm" Then
                 Messages.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                f.Close()
+                Dim Button As Button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = Answer)
+                If Button IsNot Nothing Then Button.PerformClick() Else f.Close()
             ElseIf DialogHandler IsNot Nothing Then
-                DialogHandler(f)
+                Try
+                    DialogHandler(f)
+                Catch ex As Exception
+                    HandlerFailure = ex
+                    f.Close()
+                End Try
             Else
                 f.Close()
             End If
         Next
+    End Sub
+
+    ''' <summary>
+    ''' Answers each modal form once with Answer, posted to the form's own message loop, so that the dialogs and
+    ''' message boxes it opens are answered too; a failure closes the form and fails the test.
+    ''' </summary>
+    Public Sub AnswerEach(ByVal Answer As Action(Of Form))
+        Dim Answered As New List(Of Form)
+        DialogHandler = Sub(d)
+                            If Answered.Contains(d) Then Return
+                            Answered.Add(d)
+                            d.BeginInvoke(Sub()
+                                              Try
+                                                  Answer(d)
+                                              Catch ex As Exception
+                                                  HandlerFailure = ex
+                                                  d.Close()
+                                              End Try
+                                          End Sub)
+                        End Sub
     End Sub
 
     ''' <summary>Lets the message loop run for a while (timers, queued paints).</summary>
@@ -67,6 +109,14 @@ Public Module Ui
         Loop
     End Sub
 
+    ''' <summary>Lets the message loop run until the condition holds, at most the given seconds.</summary>
+    Public Sub WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Integer = 10)
+        Dim Until As Date = Now.AddSeconds(Seconds)
+        Do Until Condition() OrElse Now > Until
+            Pump(50)
+        Loop
+    End Sub
+
     ''' <summary>A file of the checkout this file was built from.</summary>
     Public Function SourceFile(ByVal RelativePath As String, <Runtime.CompilerServices.CallerFilePath> Optional ByVal ThisFile As String = "") As String
         Return IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetDirectoryName(ThisFile)), RelativePath)
@@ -74,6 +124,7 @@ Public Module Ui
 
     ''' <summary>Builds the database file from the sample's SQL, then runs the extra SQL with its parameters.</summary>
     Public Function BuildSampleDatabase(ByVal DbFile As String, ByVal ExtraSql As String, ByVal ParamArray Values() As Object) As String
+        IO.File.Delete(DbFile)
         Using con As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & DbFile)
             con.Open()
             For Each Sql As String In {IO.File.ReadAllText(SourceFile("src/Data/nevo_sample.sql")), ExtraSql}.Where(Function(q) q <> "")
@@ -129,6 +180,13 @@ Public Module Jobs
                    f.Controls.OfType(Of Button).First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
                End Sub
     End Function
+
+    ''' <summary>Waits until the nutrient list, refilled from its timers after a change, is written out.</summary>
+    Public Sub NutrientsWritten()
+        Dim Launch As Timer = TORVIBEX.My.MyProject.Forms.frm_Start.tmr_Launch_Nutrienten_Repopulate
+        Ui.Pump(100)
+        Ui.WaitFor(Function() Not Launch.Enabled AndAlso Nutrienten_slow_writer_Current >= Nutrienten_slow_writer_lastrecord)
+    End Sub
 
     ''' <summary>Starts a new, empty worksheet without a save prompt.</summary>
     Public Sub NewWorksheet()

@@ -14,6 +14,7 @@ Public Class WorksheetTests
                    Jobs.AddProduct("101")
                    Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "200")
                    Jobs.AddProduct("107")
+                   Jobs.NutrientsWritten()
                    For Each Code In {"PROT", "FOL"}
                        f.uctl_Lv_Nutrienten.SelectedItems.Clear()
                        f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Code).Selected = True
