@@ -537,6 +537,8 @@ Public Class cls_ListViewEditable
         If col = 0 Then r.Width = Columns(0).Width
 
         If mInEditMode AndAlso row = mEditRow AndAlso col = mCurCol Then
+            ' The box follows its cell when the list scrolls sideways.
+            If mEditBox.Left <> r.X + 2 Then mEditBox.Left = r.X + 2
             cBack = EditedCellBackColor
             cFore = EditedCellForeColor
         ElseIf e.Item.Selected AndAlso col = GetEditBoxSubItemIndex() Then

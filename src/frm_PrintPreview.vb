@@ -287,9 +287,8 @@ Public Class frm_PrintPreview
     End Sub
 
     Private Sub tool_werkblad_properties_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tool_werkblad_properties.Click
-        ' The dialog may change the ini settings, so a new report is built from them. Only
-        ' Print_Preview gets Rpt2; Rpt is unchanged and is still the one printed by Enter and the
-        ' print buttons.
+        ' The dialog may change the ini settings, so a new report is built from them. Rpt2 takes
+        ' Rpt's printer and becomes Rpt, so Enter and the print buttons print what is previewed.
         My.Forms.frm_WerkbladProperties.ShowDialog(Me)
 
         Dim Rpt2 As New cls_ReportPrinter
@@ -310,6 +309,8 @@ Public Class frm_PrintPreview
                 Rpt2.SetReport_All()
         End Select
 
+        Rpt2.PrinterSettings = Rpt.PrinterSettings
+        Rpt = Rpt2
         Print_Preview.StartPage = 0
         Print_Preview.Document = Rpt2
         Print_Preview.InvalidatePreview()

@@ -465,6 +465,7 @@ Partial Public Class frm_Start
             End If
 
             'Reload Nutrienten LV
+            LastCacheKey = ""
             uctl_Lv_Nutrienten.Items.Clear()
             gsub_Nutrienten_LV_Populate(uctl_Lv_Nutrienten, uctl_lv_Samenstelling, lblStatLoader, "")
             If uctl_Lv_Nutrienten.Items.Count > 0 Then

@@ -123,7 +123,7 @@ Partial Public Class frm_Start
         Select Case intFormat
             Case 1 'Text
                 Dim data = New DataObject()
-                data.SetText(strTekst)
+                data.SetData(DataFormats.UnicodeText, strTekst)
                 ' Passing True keeps the data on the clipboard after the application exits.
                 Clipboard.SetDataObject(data, True)
 

@@ -3056,6 +3056,7 @@ OpenDatabase:
 
         Dim ini As IniFile = New IniFile(GetIniFolderName() + "config.ini")
 
+        f.StartPosition = FormStartPosition.Manual
         f.WindowState = CInt(ini.GetString(frmID, Format(1, "000") & "WindowsState", "0"))
         f.Top = CInt(ini.GetString(frmID, Format(1, "000") & "Top", "100"))
         f.Left = CInt(ini.GetString(frmID, Format(1, "000") & "Left", "100"))

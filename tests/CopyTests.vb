@@ -37,4 +37,17 @@ Public Class CopyTests
                End Sub)
     End Sub
 
+    ' The rules list copies nothing: the text item puts an empty value on the clipboard.
+    <Fact>
+    Public Sub TextFromTheRulesListIsEmpty()
+        Ui.Run(Sub()
+                   Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
+                   Clipboard.SetText("oud")
+                   Jobs.Press(f.uctl_lv_Rekenregels, Keys.Control Or Keys.Add)
+                   f.cm_KopierenTabel_Tekst_Alles.PerformClick()
+                   f.cm_copyToMenu.Close()
+                   Assert.Equal("", Clipboard.GetText())
+               End Sub)
+    End Sub
+
 End Class

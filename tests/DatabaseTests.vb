@@ -1,4 +1,5 @@
-' J17: open another database from the menu; a file that is not a database keeps the old one.
+' J17: open another database from the menu; a file that is not a database keeps the old one; the nutrients panel
+' is refilled from the new one.
 Public Class DatabaseTests
 
     <Fact>
@@ -20,6 +21,29 @@ Public Class DatabaseTests
                    Ui.DialogHandler = Jobs.PickFile(Sample)
                    f.cmi_Database.PerformClick()
                    Assert.Equal(7, f.uctl_lv_producten.Items.Count)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnotherDatabaseRefillsTheNutrientsOfTheSelectedRow()
+        Ui.Run(Sub()
+                   Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
+                   Jobs.NewWorksheet()
+                   Jobs.AddProduct("101")
+                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "100")
+                   f.ActiveControl = f.uctl_lv_Samenstelling
+                   f.uctl_lv_Samenstelling.Items(0).Selected = True
+                   Jobs.NutrientsWritten()
+                   Dim Sample As String = IO.Path.GetFullPath("nevo_sample.db")
+                   Ui.DialogHandler = Jobs.PickFile(Ui.BuildSampleDatabase(IO.Path.GetFullPath("eiwitrijk.mdb"), "update NutrientGehaltes set PROT = ? where productcode = 101", 12))
+                   Try
+                       f.cmi_Database.PerformClick()
+                       Jobs.NutrientsWritten()
+                       Assert.Equal(12.0, CDbl(f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(1).Text = "PROT").SubItems(4).Text), 5)
+                   Finally
+                       Ui.DialogHandler = Jobs.PickFile(Sample)
+                       f.cmi_Database.PerformClick()
+                   End Try
                End Sub)
     End Sub
 

@@ -1,4 +1,4 @@
-' J15 zoom of a panel pair, J16 frm_Configuratie (edit, Ctrl+S, Esc, read back) and its colour schemes.
+' The main window's place, J15 zoom of a panel pair, J16 frm_Configuratie (edit, Ctrl+S, Esc, read back) and its colour schemes.
 Public Class LayoutConfigTests
 
     Private Shared Calls As Integer
@@ -14,6 +14,11 @@ Public Class LayoutConfigTests
                                lv.ItemSelectAndFocus(lv.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Key).Index)
                                StepOnRow(lv)
                            End Sub
+    End Sub
+
+    <Fact>
+    Public Sub TheMainWindowStartsWhereConfigIniPlacesIt()
+        Ui.Run(Sub() Assert.Equal(New Point(60, 40), TORVIBEX.My.MyProject.Forms.frm_Start.Location))
     End Sub
 
     <Fact>

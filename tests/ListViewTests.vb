@@ -54,6 +54,24 @@ Public Class ListViewTests
                End Sub)
     End Sub
 
+    ' The user drags the list's sideways scroll bar (Mono's list keeps it in h_scroll); the open box moves with its
+    ' cell, so a click on the box's place is a click on the edited cell.
+    <Fact>
+    Public Sub TheEditBoxFollowsItsCellWhenTheListScrollsSideways()
+        Ui.Run(Sub()
+                   Dim lv = TORVIBEX.My.MyProject.Forms.frm_Start.uctl_lv_Samenstelling
+                   Jobs.NewWorksheet()
+                   Jobs.AddProduct("101")
+                   lv.ActivateEditMode(4)
+                   Dim Box As TextBox = lv.Controls.OfType(Of TextBox).First
+                   Dim Bar = CType(GetType(ListView).GetField("h_scroll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lv), ScrollBar)
+                   Bar.Value = 400
+                   Ui.Pump()
+                   Dim Hit = lv.HitTest(Box.Left + 1, Box.Top + 1)
+                   Assert.Equal(4, Hit.Item.SubItems.IndexOf(Hit.SubItem))
+               End Sub)
+    End Sub
+
     ' frm_Configuratie: the value written on Enter goes to config.ini, Ctrl+S closes the window.
     <Fact>
     Public Sub ConfigurationEditWritesTheIniAndCtrlSCloses()

@@ -138,12 +138,13 @@ Public Module Ui
     End Function
 
     ' The program reads config.ini from the current folder under Mono; the database is built from the sample's SQL.
+    ' The main window's place is the one a closed earlier start left there.
     Private Sub StartProgram()
         Dim WorkFolder As String = IO.Path.Combine(IO.Path.GetTempPath, "torvibex-tests-" & Process.GetCurrentProcess.Id)
         IO.Directory.CreateDirectory(WorkFolder)
         Environment.CurrentDirectory = WorkFolder
         Dim DbFile As String = BuildSampleDatabase(IO.Path.Combine(WorkFolder, "nevo_sample.db"), "")
-        IO.File.WriteAllLines("config.ini", {"[NEVODatabase]", "ConnectionString=PROVIDER=Microsoft.Jet.OLEDB.4.0; Data Source=" & DbFile & ";"})
+        IO.File.WriteAllLines("config.ini", {"[NEVODatabase]", "ConnectionString=PROVIDER=Microsoft.Jet.OLEDB.4.0; Data Source=" & DbFile & ";", "[Start]", "001Top=40", "001Left=60"})
         TORVIBEX.My.MyProject.Forms.frm_Start.Show()
         Pump()
     End Sub

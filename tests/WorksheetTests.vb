@@ -58,19 +58,40 @@ Public Class WorksheetTests
                End Sub)
     End Sub
 
+    ''' <summary>Loads a copy of the sample .slw after New; returns its path.</summary>
+    Private Shared Function LoadSample() As String
+        Jobs.NewWorksheet()
+        Dim Blad As String = IO.Path.GetFullPath("lunch.slw")
+        IO.File.Copy(Ui.SourceFile("tests/Data/sample.slw"), Blad, True)
+        TORVIBEX.My.MyProject.Forms.frm_Start.LadenWerkblad(Blad)
+        Return Blad
+    End Function
+
+    ''' <summary>The text of the PDF that the PDF printer wrote (to ~/PDF) since Started and that holds Marker.</summary>
+    Private Shared Function PrintedText(ByVal Started As Date, ByVal Marker As String) As String
+        Dim PdfFolder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim Deadline = Now.AddSeconds(30)
+        Do While Now < Deadline
+            Threading.Thread.Sleep(500)
+            For Each Pdf In If(IO.Directory.Exists(PdfFolder), IO.Directory.GetFiles(PdfFolder, "*.pdf"), {})
+                If IO.File.GetLastWriteTime(Pdf) < Started Then Continue For
+                Dim p = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                Dim t = p.StandardOutput.ReadToEnd()
+                If t.Contains(Marker) Then IO.File.Delete(Pdf) : Return t
+            Next
+        Loop
+        Return Nothing
+    End Function
+
     ' The sample .slw selects Volkorenbrood (2 x 35 g) and Appel (150 g), not Bier pils; the preview's report is
     ' printed to the PDF printer (cups-pdf writes it to ~/PDF) and read back with pdftotext.
     <Fact>
     Public Sub CompositionReportHoldsTheSelectedRowsAndTheirTotal()
         Dim Blad As String = Nothing
-        Dim PdfFolder = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
         Dim Started = Now.AddSeconds(-1)
         Ui.Run(Sub()
                    Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
-                   Jobs.NewWorksheet()
-                   Blad = IO.Path.GetFullPath("lunch.slw")
-                   IO.File.Copy(Ui.SourceFile("tests/Data/sample.slw"), Blad, True)
-                   f.LadenWerkblad(Blad)
+                   Blad = LoadSample()
                    Dim Ticks As Integer = 0
                    Ui.DialogHandler = Sub(d)
                                           Ticks += 1
@@ -79,22 +100,33 @@ Public Class WorksheetTests
                                       End Sub
                    f.tool_Printen_Samenstelling.PerformClick()
                End Sub)
-        Dim Text As String = Nothing
-        Dim Deadline = Now.AddSeconds(30)
-        Do While Text Is Nothing AndAlso Now < Deadline
-            Threading.Thread.Sleep(500)
-            For Each Pdf In If(IO.Directory.Exists(PdfFolder), IO.Directory.GetFiles(PdfFolder, "*.pdf"), {})
-                If IO.File.GetLastWriteTime(Pdf) < Started Then Continue For
-                Dim p = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & Pdf & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-                Dim t = p.StandardOutput.ReadToEnd()
-                If t.Contains(Blad) Then Text = t : IO.File.Delete(Pdf)
-            Next
-        Loop
+        Dim Text As String = PrintedText(Started, Blad)
         Assert.NotNull(Text)
         Assert.Matches("1 +101 ?Volkorenbrood +2 +35\.0 ?g +70\.0 ?g", Text)
         Assert.Matches("2 +104 ?Appel +1 +150\.0 ?g +150\.0 ?g", Text)
         Assert.Matches("Totaal ingevoerd gewicht : +220\.0 g", Text)
         Assert.DoesNotContain("Bier", Text)
+    End Sub
+
+    ' A description changed from the preview's properties button is in the preview and in the printed report.
+    <Fact>
+    Public Sub PrintAfterThePreviewsPropertiesHasTheNewDescription()
+        Dim Started = Now.AddSeconds(-1)
+        Ui.Run(Sub()
+                   LoadSample()
+                   Ui.AnswerEach(Sub(d)
+                                     If TypeOf d Is frm_WerkbladProperties Then
+                                         CType(d, frm_WerkbladProperties).txtWerkblad_Oms1.Text = "Avondeten"
+                                         CType(d, frm_WerkbladProperties).btnOk.PerformClick()
+                                     Else
+                                         Ui.WaitFor(Function() d.Text = "Samenstelling voorbeeld")
+                                         CType(d, frm_PrintPreview).tool_werkblad_properties.PerformClick()
+                                         CType(d, frm_PrintPreview).tool_print.PerformClick()
+                                     End If
+                                 End Sub)
+                   TORVIBEX.My.MyProject.Forms.frm_Start.tool_Printen_Samenstelling.PerformClick()
+               End Sub)
+        Assert.NotNull(PrintedText(Started, "Avondeten"))
     End Sub
 
     <Fact>
