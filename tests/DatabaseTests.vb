@@ -32,7 +32,7 @@ Public Class DatabaseTests
                    Jobs.AddProduct("101")
                    Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "100")
                    f.ActiveControl = f.uctl_lv_Samenstelling
-                   f.uctl_lv_Samenstelling.Items(0).Selected = True
+                   Jobs.ClickRows(f.uctl_lv_Samenstelling, 0)
                    Jobs.NutrientsWritten()
                    Dim Sample As String = IO.Path.GetFullPath("nevo_sample.db")
                    Ui.DialogHandler = Jobs.PickFile(Ui.BuildSampleDatabase(IO.Path.GetFullPath("eiwitrijk.mdb"), "update NutrientGehaltes set PROT = ? where productcode = 101", 12))

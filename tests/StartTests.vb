@@ -37,9 +37,7 @@ Public Class StartTests
                    Jobs.AddProduct("107")
                    Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "100")
                    f.ActiveControl = f.uctl_lv_Samenstelling
-                   For Each Item As ListViewItem In f.uctl_lv_Samenstelling.Items
-                       Item.Selected = True
-                   Next
+                   Jobs.ClickRows(f.uctl_lv_Samenstelling, 0, 1)
                    Jobs.NutrientsWritten()
                    ' PROT: 200 g x 10 / 100 + 100 g x 6 / 50; NA: 200 x 400 / 100 + 100 x 70 / 50
                    Dim Totals = f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.SubItems(1).Text, Function(i) i.SubItems(4).Text)

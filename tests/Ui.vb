@@ -61,6 +61,7 @@ Public Module Ui
     End Sub
 
     Private Sub CloseDialogs(ByVal sender As Object, ByVal e As EventArgs)
+        EndLoopOfDisposedDialog()
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
             If Not f.Modal Then Continue For
             If f.GetType.Name = "MessageBoxForm" Then
@@ -78,6 +79,24 @@ Public Module Ui
                 f.Close()
             End If
         Next
+    End Sub
+
+    Private QuitPostedFor As Form
+
+    ''' <summary>
+    ''' Mono ends a modal loop only while its form has a handle. A dialog that disposes itself in its Closed handler
+    ''' (frm_LayoutDesigner), closed from a timer tick, can lose the handle first; its loop then runs on with no form
+    ''' left to close. A quit message, taken by the innermost loop, ends that loop alone.
+    ''' </summary>
+    Private Sub EndLoopOfDisposedDialog()
+        Dim Forms As Assembly = GetType(Form).Assembly
+        Dim Thread As Type = Forms.GetType("System.Windows.Forms.Application+MWFThread")
+        Dim Innermost = CType(Thread.GetProperty("Context").GetValue(Thread.GetProperty("Current").GetValue(Nothing)), ApplicationContext)
+        If Innermost Is Nothing OrElse Innermost.MainForm Is Nothing OrElse Not Innermost.MainForm.IsDisposed OrElse Innermost.MainForm Is QuitPostedFor Then Return
+        QuitPostedFor = Innermost.MainForm
+        Dim Msg As Type = Forms.GetType("System.Windows.Forms.Msg")
+        Forms.GetType("System.Windows.Forms.XplatUI").GetMethod("PostMessage", BindingFlags.Static Or BindingFlags.NonPublic, Nothing, {GetType(IntPtr), Msg, GetType(IntPtr), GetType(IntPtr)}, Nothing).
+            Invoke(Nothing, {Host.Handle, [Enum].ToObject(Msg, &H12), IntPtr.Zero, IntPtr.Zero}) ' WM_QUIT
     End Sub
 
     ''' <summary>
@@ -172,6 +191,14 @@ Public Module Jobs
         If Not e.SuppressKeyPress AndAlso Key = Keys.Enter Then
             c.GetType.GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New KeyPressEventArgs(ChrW(13))})
         End If
+    End Sub
+
+    ''' <summary>Selects the rows as clicks with Ctrl do; the release of the click starts the nutrient refresh.</summary>
+    Public Sub ClickRows(ByVal lv As ListView, ByVal ParamArray Rows() As Integer)
+        For Each Row As Integer In Rows
+            lv.Items(Row).Selected = True
+        Next
+        lv.GetType.GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lv, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
     End Sub
 
     ''' <summary>Answers the program's file dialog with this file, as a user typing its name and pressing Open.</summary>
