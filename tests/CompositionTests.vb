@@ -16,10 +16,6 @@ Public Class CompositionTests
         Ui.Answer = Nothing
     End Sub
 
-    Private Shared Sub Raise(ByVal c As Control, ByVal Method As String, ByVal e As EventArgs)
-        c.GetType.GetMethod(Method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
-    End Sub
-
     ''' <summary>Right mouse button down on a cell, then the menu item whose text starts with Text.</summary>
     Private Shared Sub MenuOnCell(ByVal lv As cls_ListViewEditable, ByVal row As Integer, ByVal col As Integer, ByVal Text As String)
         lv.ItemSelectAndFocus(row)

@@ -185,12 +185,15 @@ Public Module Jobs
         Press(Box, Keys.Enter)
     End Sub
 
+    ''' <summary>Calls the control's own On... method, as the input the event stands for does.</summary>
+    Public Sub Raise(ByVal c As Control, ByVal Method As String, ByVal e As EventArgs)
+        c.GetType.GetMethod(Method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
     Public Sub Press(ByVal c As Control, ByVal Key As Keys)
         Dim e As New KeyEventArgs(Key)
-        c.GetType.GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
-        If Not e.SuppressKeyPress AndAlso Key = Keys.Enter Then
-            c.GetType.GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {New KeyPressEventArgs(ChrW(13))})
-        End If
+        Raise(c, "OnKeyDown", e)
+        If Not e.SuppressKeyPress AndAlso Key = Keys.Enter Then Raise(c, "OnKeyPress", New KeyPressEventArgs(ChrW(13)))
     End Sub
 
     ''' <summary>Selects the rows as clicks with Ctrl do; the release of the click starts the nutrient refresh.</summary>
@@ -198,7 +201,7 @@ Public Module Jobs
         For Each Row As Integer In Rows
             lv.Items(Row).Selected = True
         Next
-        lv.GetType.GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lv, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+        Raise(lv, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
     End Sub
 
     ''' <summary>Answers the program's file dialog with this file, as a user typing its name and pressing Open.</summary>
