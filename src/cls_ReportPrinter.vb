@@ -301,6 +301,10 @@ Public Class cls_ReportPrinter
 
     Public Sub Afdrukken_BeginPrint(sender As Object, e As PrintEventArgs) Handles Me.BeginPrint
 
+        If _HeaderFont IsNot Nothing Then _HeaderFont.Dispose()
+        If _HeaderDetailFont IsNot Nothing Then _HeaderDetailFont.Dispose()
+        If _ColHeader IsNot Nothing Then _ColHeader.Dispose()
+        If _DetailFont IsNot Nothing Then _DetailFont.Dispose()
         _HeaderFont = New Font(FontFamily.GenericSansSerif, 14, FontStyle.Bold, GraphicsUnit.Point)
         _HeaderDetailFont = New Font(FontFamily.GenericSansSerif, 9, FontStyle.Bold, GraphicsUnit.Point)
         _ColHeader = New Font(FontFamily.GenericSansSerif, 9, FontStyle.Bold, GraphicsUnit.Point)
@@ -620,10 +624,17 @@ Public Class cls_ReportPrinter
                     End If
 
                     ' The check happens after a full row, plus its total row if any, so a page can
-                    ' hold a row or two more than _MaxDetailRows. The next page resumes at r + 1.
-                    If DetailRow > _MaxDetailRows Then
+                    ' hold a row or two more than _MaxDetailRows. The next page resumes at r + 1,
+                    ' or at the next part when r was the last printed row of this part.
+                    If DetailRow > _MaxDetailRows AndAlso (r <> _EndingRow OrElse ReportPartOrder(_ReportPart + 1) > 0) Then
                         _RowIndex = r + 1
+                        If r = _EndingRow Then
+                            _ReportPart += 1
+                            _RowIndex = 0
+                        End If
                         _Pagina += 1
+                        sd.Dispose()
+                        hd.Dispose()
                         e.HasMorePages = True
                         Return
                     End If
@@ -636,6 +647,8 @@ Public Class cls_ReportPrinter
 
         Loop
 
+        sd.Dispose()
+        hd.Dispose()
         e.HasMorePages = False
         ' Only now is the page count known. It is used for "n/m" in the next print run.
         _MaxPagina = _Pagina

@@ -108,6 +108,33 @@ Public Class WorksheetTests
         Assert.DoesNotContain("Bier", Text)
     End Sub
 
+    ' Caption, column header and the two selected rows make 4 lines a part, 5 with a total: with at most 3 a page,
+    ' each break falls after a part's last selected row. The next page starts the next part; no caption and column
+    ' header are printed again for the unselected Bier pils row, and no page follows the last part.
+    <Fact>
+    Public Sub CompositionReportThatBreaksAfterAPartsLastSelectedRowStartsTheNextPart()
+        Dim Started = Now.AddSeconds(-1)
+        Ui.Run(Sub()
+                   Dim ini As New IniFile("config.ini")
+                   ini.WriteInteger("Printing", "MaxDetailRows", 3)
+                   LoadSample()
+                   Ui.AnswerEach(Sub(d)
+                                     Ui.WaitFor(Function() d.Text = "Samenstelling voorbeeld")
+                                     CType(d, frm_PrintPreview).tool_print.PerformClick()
+                                 End Sub)
+                   Try
+                       TORVIBEX.My.MyProject.Forms.frm_Start.tool_Printen_Samenstelling.PerformClick()
+                   Finally
+                       ini.WriteInteger("Printing", "MaxDetailRows", 55)
+                   End Try
+               End Sub)
+        Dim Text As String = PrintedText(Started, "lunch.slw")
+        For Each Caption In {"L01 :", "L02 :", "L03 :"}
+            Assert.Single(Text.Split(ChrW(12)), Function(Page) Page.Contains(Caption))
+        Next
+        Assert.Contains("Pagina 3/3", Text)
+    End Sub
+
     ' A description changed from the preview's properties button is in the preview and in the printed report.
     <Fact>
     Public Sub PrintAfterThePreviewsPropertiesHasTheNewDescription()
