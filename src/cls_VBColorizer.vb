@@ -869,7 +869,7 @@ Public Class cls_VBColorizer
                         Else
                             sepWord = cf2 & "Second" & cf1
                         End If
-                    Case "SQN"
+                    Case "SGN"
                         If IsCurrKeyWord Then
                             sepWord = cf2 & sepWord & cf1
                         Else
@@ -1169,10 +1169,10 @@ gotProc:
         ' overwritten, not cleared.
         intHighLightProcNamesPtr = 0
         Do While Trim(strSource) <> ""
-            ' Rows are split on vbLf only. Tabs become spaces so that a tab after the keyword
-            ' still separates it from the name.
+            ' Rows are split on vbLf only. Tabs and carriage returns become spaces so that a tab
+            ' after the keyword still separates it from the name.
             strCurrentRow = Trim(LeftDeli(strSource, vbLf))
-            strCurrentRow = Replace(strCurrentRow, vbTab, " ")
+            strCurrentRow = Replace(Replace(strCurrentRow, vbTab, " "), vbCr, " ")
             strCurrentRow = Trim(strCurrentRow)
             CurrentRowIndex = CurrentRowIndex + 1
             intRemark = FindRemark(strCurrentRow)
@@ -1191,14 +1191,20 @@ gotProc:
                     CurrentProcName = Trim(LeftDeli(strCurrentRowLeft, " "))
                     CurrentProcName = Trim(LeftDeli(CurrentProcName, "("))
                     ' strHighLightProcNames(100) has indices 0 to 100 and index 0 stays unused, so
-                    ' 100 names fit. The 101st Sub or Function throws IndexOutOfRangeException.
+                    ' 100 names fit. The array grows when a further name needs room.
                     intHighLightProcNamesPtr += 1
+                    If intHighLightProcNamesPtr > UBound(strHighLightProcNames) Then
+                        ReDim Preserve strHighLightProcNames(intHighLightProcNamesPtr)
+                    End If
                     strHighLightProcNames(intHighLightProcNamesPtr) = CurrentProcName
                 Case "function"
                     strCurrentRowLeft = Trim(strCurrentRow)
                     CurrentProcName = Trim(LeftDeli(strCurrentRowLeft, " "))
                     CurrentProcName = Trim(LeftDeli(CurrentProcName, "("))
                     intHighLightProcNamesPtr += 1
+                    If intHighLightProcNamesPtr > UBound(strHighLightProcNames) Then
+                        ReDim Preserve strHighLightProcNames(intHighLightProcNamesPtr)
+                    End If
                     strHighLightProcNames(intHighLightProcNamesPtr) = CurrentProcName
             End Select
         Loop
