@@ -196,23 +196,23 @@ Public Class cls_WEBPOST
                     ' written below.
                     oRequest.ContentLength = strFormfields.Length + strFileheader.Length + strMultipartTrailer.Length + fi.Length
                     ' ContentLength has to be set before the request stream is opened.
-                    Dim oIO As IO.Stream = oRequest.GetRequestStream
+                    Using oIO As IO.Stream = oRequest.GetRequestStream
                     String_writeIO(oIO, strFormfields)
                     String_writeIO(oIO, strFileheader)
                     File_writeIO(oIO, Filename)
                     String_writeIO(oIO, strMultipartTrailer)
-                    oIO.Close()
+                    End Using
                 End If
 
                 If mFilename = "" Then
                     Dim strFormfields As String = Formfields_get()
                     Dim strMultipartTrailer = MultipartTrailer_get()
                     oRequest.ContentLength = strFormfields.Length + strMultipartTrailer.Length
-                    Dim oIO = oRequest.GetRequestStream
+                    Using oIO = oRequest.GetRequestStream
 
                     String_writeIO(oIO, strFormfields)
                     String_writeIO(oIO, strMultipartTrailer)
-                    oIO.Close()
+                    End Using
                 End If
 
             End If
@@ -328,7 +328,7 @@ Public Class cls_WEBPOST
 
     Sub File_writeIO(ByVal io As Stream, ByVal strFilename As String)
 
-        Dim oFilestream As New FileStream(strFilename, FileMode.Open, System.IO.FileAccess.Read)
+        Using oFilestream As New FileStream(strFilename, FileMode.Open, System.IO.FileAccess.Read)
 
         oFilestream.Seek(0, System.IO.SeekOrigin.Begin)
         ' BufferSize must be at least 1. The default is 10240 bytes.
@@ -339,7 +339,7 @@ Public Class cls_WEBPOST
             io.Write(oBuffer, 0, bytesread)
             bytesread = oFilestream.Read(oBuffer, 0, BufferSize)
         Loop
-        oFilestream.Close()
+        End Using
     End Sub
 
 End Class
