@@ -386,8 +386,9 @@ Public Class frm_Configuratie
         Dim Value As String
         Dim mKey As String
 
-        ' Any exception is dropped silently, including an empty selection at SelectedItems(0) or a
-        ' CInt overflow. Steps that ran before the throw, such as a WriteString, stay done.
+        ' A CInt overflow is reported to the user. Any other exception is dropped silently,
+        ' including an empty selection at SelectedItems(0). Steps that ran before the throw, such
+        ' as a WriteString, stay done.
         Try
             Dim Config = New IniFile(GetIniFolderName() + "config.ini")
 
@@ -518,6 +519,8 @@ Public Class frm_Configuratie
             End Select
 
 
+        Catch Exc As OverflowException
+            MsgBox("De ingevoerde waarde is te groot en is niet opgeslagen.", MsgBoxStyle.Exclamation)
         Catch Exc As Exception
         End Try
 
