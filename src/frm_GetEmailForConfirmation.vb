@@ -85,8 +85,12 @@ Public Class frm_GetEmailForConfirmation
         m_Pass = txtPassword.Text.Trim
         m_Pass1 = txtConfirm.Text.Trim
 
-        If m_Email <> m_Email1 Then
-            MsgBox("Emailadressen komen niet met elkaar overeen.", , "Bevestigen bestelopdracht")
+        If m_Email <> m_Email1 Or m_Email = "" Then
+            If m_Email = "" Then
+                MsgBox("Vul een (verplicht) emailadres in.", , "Bevestigen bestelopdracht")
+            Else
+                MsgBox("Emailadressen komen niet met elkaar overeen.", , "Bevestigen bestelopdracht")
+            End If
             txtEmail.Focus()
             Exit Sub
         End If
