@@ -15,6 +15,7 @@ Public Class frm_LayoutDesignerFieldAdd
         Layout_NieuwVeld.veldnaam = ""
         Layout_NieuwVeld.LinkMetTabel = ""
         Layout_NieuwVeld.LinkMetVeld = ""
+        Layout_NieuwVeld.DuplicaatVanVeld = ""
 
         ' Setup layout property menu
         pbox_NewField.PropertyBoxSetup(cls_PropertyBox.PropertyBoxType.LayoutNewField)
