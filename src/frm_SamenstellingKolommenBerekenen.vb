@@ -109,8 +109,14 @@ Public Class frm_SamenstellingKolommenBerekenen
                 Case 1, 2, 3
                     If chkMinIn.Checked Then
                         tmpString(4) = frm_Start.uctl_lv_Samenstelling.SelectedItems(i).SubItems(6).Text
+                        If Trim(tmpString(4)) <> "" Then
+                            TotaalGewicht += (CDbl(frm_Start.uctl_lv_Samenstelling.SelectedItems(i).SubItems(3).Text) * CDbl(frm_Start.uctl_lv_Samenstelling.SelectedItems(i).SubItems(6).Text))
+                        End If
                     ElseIf chkMaxIn.Checked Then
                         tmpString(4) = frm_Start.uctl_lv_Samenstelling.SelectedItems(i).SubItems(8).Text
+                        If Trim(tmpString(4)) <> "" Then
+                            TotaalGewicht += (CDbl(frm_Start.uctl_lv_Samenstelling.SelectedItems(i).SubItems(3).Text) * CDbl(frm_Start.uctl_lv_Samenstelling.SelectedItems(i).SubItems(8).Text))
+                        End If
                     ElseIf chkUsrIn.Checked Then
                         tmpString(4) = frm_Start.uctl_lv_Samenstelling.SelectedItems(i).SubItems(4).Text
                         ' A blank value is still listed but left out of the total. The calculate
@@ -206,11 +212,11 @@ Public Class frm_SamenstellingKolommenBerekenen
         Call SetColorOfLV(uctl_lv_results, "Venster:Algemeen:" & Venster)
     End Sub
     Private Sub ResetToIntial()
-        ' RekenModi 1 matches tab 0, which is selected below. Setting SelectedIndex in code does
-        ' not raise tabc_math_Click, which otherwise keeps the two in step.
+        ' RekenModi 1 matches tab 0, which is selected below. Setting SelectedIndex in code raises
+        ' tabc_math_Click only when the index changes, and that handler keeps the two in step.
         RekenModi = 1
-        chkMinIn.Checked = False : chkMaxIn.Checked = False : chkUsrIn.Checked = False
-        chkMin.Checked = False : chkMax.Checked = False : chkUsr.Checked = False
+        chkMinIn.Checked = False : chkMaxIn.Checked = False : chkUsrIn.Checked = False : chkHvOptIn.Checked = False
+        chkMin.Checked = False : chkMax.Checked = False : chkUsr.Checked = False : chkHvOpt.Checked = False
 
         chkSelAll.Checked = False : chkSelCurrent.Checked = True
 
@@ -258,8 +264,8 @@ Public Class frm_SamenstellingKolommenBerekenen
             Dim percentage As Double
             Dim totaalSel As Double
 
-            ' TotaalGewicht is only built from HvUsr or HvOpt input. With Min, Max or no input it
-            ' stays 0, and a Double division by zero gives Infinity or NaN instead of an
+            ' TotaalGewicht is built from the chosen input. With no input it stays 0, and a
+            ' Double division by zero gives Infinity or NaN instead of an
             ' exception.
             percentage = CDbl(TotaalGewicht / 100)
 
@@ -614,7 +620,7 @@ Public Class frm_SamenstellingKolommenBerekenen
         End Try
     End Sub
 
-    Private Sub tabc_math_Click(sender As Object, e As EventArgs) Handles tabc_math.Click
+    Private Sub tabc_math_Click(sender As Object, e As EventArgs) Handles tabc_math.SelectedIndexChanged
         ' Tab index 0 to 3 maps to RekenModi 1 to 4. The list is rebuilt because the value columns
         ' differ per mode.
         Select Case tabc_math.SelectedIndex

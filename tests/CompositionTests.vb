@@ -206,6 +206,31 @@ Public Class CompositionTests
                End Sub)
     End Sub
 
+    ' The calculator from the Min column: 100 g and 300 g scaled to 800 g. A tab chosen by keyboard (only the
+    ' selected index changes, no click) switches the list to counts.
+    <Fact>
+    Public Sub ColumnCalculatorFromMinAndATabChosenByKeyboard()
+        Ui.Run(Sub()
+                   Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
+                   Jobs.NewWorksheet()
+                   For Each Row In {("101", "100"), ("103", "300")}
+                       Jobs.AddProduct(Row.Item1)
+                       Jobs.TypeInCell(f.uctl_lv_Samenstelling, LvCols.Samenstelling_Min, Row.Item2)
+                   Next
+                   WithDialog(Sub(d)
+                                  Dim k = CType(d, frm_SamenstellingKolommenBerekenen)
+                                  Raise(k.chkSelAll, "OnClick", EventArgs.Empty)
+                                  Raise(k.chkMinIn, "OnClick", EventArgs.Empty)
+                                  k.txtEindGewicht.Text = "800"
+                                  k.btnUitvoerenVerh.PerformClick()
+                                  Assert.Equal({"200.0", "600.0"}, k.uctl_lv_results.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text))
+                                  k.tabc_math.SelectedIndex = 3
+                                  Assert.Equal({"st", "st"}, k.uctl_lv_results.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(6).Text))
+                                  k.Close()
+                              End Sub, Sub() f.tool_recalc_minmax.PerformClick())
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub ProductCodeMenuInTheCompositionReplacesTheProduct()
         Ui.Run(Sub()
