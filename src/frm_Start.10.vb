@@ -29,8 +29,8 @@ Partial Public Class frm_Start
             ' window's dimensions.
             Me.print_Preview.Size = New System.Drawing.Size(Me.Width, Me.Height)
             Me.print_Preview.WindowState = FormWindowState.Maximized
-            ' Show is modeless: the main window stays usable while this preview is open.
-            Me.print_Preview.Show(Me)
+            ' ShowDialog blocks the main window until the preview is closed.
+            Me.print_Preview.ShowDialog(Me)
             Exit Sub
         End If
 
