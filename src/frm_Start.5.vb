@@ -127,6 +127,7 @@ Partial Public Class frm_Start
 
       ' A product must be selected in the Producten list as well, because SelectedItems(0) there
       ' throws when it is empty.
+      If uctl_lv_producten.SelectedItems.Count = 0 Then Exit Sub
       strMsg = "Wilt u " & uctl_lv_Samenstelling.SelectedItems(0).SubItems(1).Text & ", " & uctl_lv_Samenstelling.SelectedItems(0).SubItems(2).Text & vbCrLf & vbCrLf
       strMsg = strMsg & "vervangen met " & uctl_lv_producten.SelectedItems(0).SubItems(1).Text & ", " & uctl_lv_producten.SelectedItems(0).SubItems(2).Text & " ?"
 
