@@ -842,7 +842,6 @@ Partial Public Class frm_Start
             SplitContainer2.SplitterDistance = Me.Width
             SplitContainer2.SplitterWidth = 1
         Else
-            Split8Hidden = False
             Split2Hidden = False
             SplitContainer2.SplitterDistance = Me.Width / 3
             SplitContainer2.SplitterWidth = 4
