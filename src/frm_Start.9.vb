@@ -55,7 +55,7 @@ Partial Public Class frm_Start
                         strTekst &= uctl_lv_Samenstelling.Columns(kolomnr).Text
                         strTekstCSV &= uctl_lv_Samenstelling.Columns(kolomnr).Text
                         strHTML &= "<TD>"
-                        strHTML &= uctl_lv_Samenstelling.Columns(kolomnr).Text
+                        strHTML &= HtmlTekst(uctl_lv_Samenstelling.Columns(kolomnr).Text)
 
                         If kolomnr < (uctl_lv_Samenstelling.Columns.Count - 1) Then
                             strTekst &= vbTab
@@ -82,7 +82,7 @@ Partial Public Class frm_Start
                         strTekst &= uctl_lv_Samenstelling.Items(iRowID).SubItems.Item(kolomnr).Text
                         strTekstCSV &= uctl_lv_Samenstelling.Items(iRowID).SubItems.Item(kolomnr).Text
                         strHTML &= "<TD>"
-                        strHTML &= uctl_lv_Samenstelling.Items(iRowID).SubItems.Item(kolomnr).Text
+                        strHTML &= HtmlTekst(uctl_lv_Samenstelling.Items(iRowID).SubItems.Item(kolomnr).Text)
                         If kolomnr < 12 Then
                             strTekst &= vbTab
                             strTekstCSV &= ";"
@@ -146,6 +146,11 @@ Partial Public Class frm_Start
         End Select
 
     End Sub
+
+    Private Function HtmlTekst(ByVal strWaarde As String) As String
+        If strWaarde Is Nothing Then Return ""
+        Return strWaarde.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
+    End Function
 
     Private Sub tool_lay_Click(sender As Object, e As EventArgs) Handles tool_lay.Click
         My.Forms.frm_LayoutDesigner.ShowDialog()
