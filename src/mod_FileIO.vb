@@ -7,9 +7,10 @@ Module mod_FileIO
         Dim f As String = ""
         Try
             ' Do some action or other that may cause an exception
-            Dim rdr As New IO.StreamReader(FullPath)
-            f = rdr.ReadToEnd
-            rdr.Close()
+            Using rdr As New IO.StreamReader(FullPath)
+                f = rdr.ReadToEnd
+                rdr.Close()
+            End Using
         Catch ex As Exception
             ' Code to run if exception occurs
             f = ""
@@ -23,9 +24,10 @@ Module mod_FileIO
         Try
             ' False means an existing file is overwritten; the result is True only once the write
             ' and the close both succeed.
-            Dim objWriter As New System.IO.StreamWriter(FullPath, False)
-            objWriter.Write(strData)
-            objWriter.Close()
+            Using objWriter As New System.IO.StreamWriter(FullPath, False)
+                objWriter.Write(strData)
+                objWriter.Close()
+            End Using
             SaveFile = True
         Catch ex As Exception
             SaveFile = False
@@ -37,9 +39,10 @@ Module mod_FileIO
         AppendFile = False
         Try
             ' True appends to an existing file and creates it when absent.
-            Dim objWriter As New System.IO.StreamWriter(FullPath, True)
-            objWriter.Write(strData)
-            objWriter.Close()
+            Using objWriter As New System.IO.StreamWriter(FullPath, True)
+                objWriter.Write(strData)
+                objWriter.Close()
+            End Using
             AppendFile = True
         Catch ex As Exception
             AppendFile = False
