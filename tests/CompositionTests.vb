@@ -1,4 +1,4 @@
-' J3-J7 and J9: the composition and rules lists of the main form, their edit dialogs and the column calculator,
+' The composition and rules lists of the main form, their edit dialogs and the column calculator,
 ' driven through the handlers a user reaches on the sample database.
 Public Class CompositionTests
 
@@ -75,7 +75,7 @@ Public Class CompositionTests
                End Sub)
     End Sub
 
-    ' J5 and issue 3 in the row dialog: Enter opens it, Down skips the locked row, a locked row refuses the
+    ' The row dialog: Enter opens it, Down skips the locked row, a locked row refuses the
     ' editor, Ctrl+S saves and closes.
     <Fact>
     Public Sub RowDialogOpenedWithEnterSavesWithCtrlS()
@@ -160,7 +160,7 @@ Public Class CompositionTests
                End Sub)
     End Sub
 
-    ' J7, and Toepassen saving each row with its own Actief flags.
+    ' The column calculator, and Toepassen saving each row with its own Actief flags.
     <Fact>
     Public Sub ColumnCalculatorModesAndToepassen()
         Ui.Run(Sub()
@@ -247,7 +247,7 @@ Public Class CompositionTests
                End Sub)
     End Sub
 
-    ' J9 in the list: add nutrients, edit in place, Space and the Ja/Nee menu, move, select all, delete.
+    ' The rules list: add nutrients, edit in place, Space and the Ja/Nee menu, move, select all, delete.
     <Fact>
     Public Sub RulesAddEditToggleMoveAndDelete()
         Ui.Run(Sub()
@@ -280,7 +280,7 @@ Public Class CompositionTests
                End Sub)
     End Sub
 
-    ' J9 in frm_Rekenregels_Wijzigen and issue 3 there: Enter opens it, Down skips the locked rows, a locked row
+    ' frm_Rekenregels_Wijzigen: Enter opens it, Down skips the locked rows, a locked row
     ' refuses the editor, Ctrl+S saves and closes; the dialog deletes the rule.
     <Fact>
     Public Sub RuleDialogOpenedWithEnterSavesWithCtrlSAndDeletes()

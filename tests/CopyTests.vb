@@ -1,4 +1,4 @@
-' J13: copying the selected composition rows through the copy menu (Ctrl+numpad Plus in the list).
+' Copying the selected composition rows through the copy menu (Ctrl+numpad Plus in the list).
 Public Class CopyTests
 
     ''' <summary>Two composition rows selected, the copy menu opened as the list's shortcut does, one item clicked.</summary>

@@ -1,4 +1,4 @@
-' J17: open another database from the menu; a file that is not a database keeps the old one; the nutrients panel
+' Open another database from the menu; a file that is not a database keeps the old one; the nutrients panel
 ' is refilled from the new one.
 Public Class DatabaseTests
 

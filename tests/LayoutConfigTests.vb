@@ -1,4 +1,4 @@
-' The main window's place, J15 zoom of a panel pair, J16 frm_Configuratie (edit, Ctrl+S, Esc, read back) and its colour schemes.
+' The main window's place, zoom of a panel pair, frm_Configuratie (edit, Ctrl+S, Esc, read back) and its colour schemes.
 Public Class LayoutConfigTests
 
     Private Shared Calls As Integer

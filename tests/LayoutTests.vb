@@ -1,4 +1,4 @@
-' J14 and issue 5: HTML layouts made in the layout designer and the copy they put on the clipboard.
+' HTML layouts made in the layout designer and the copy they put on the clipboard.
 Public Class LayoutTests
 
     ''' <summary>Composition rows 101 (200 g) and 107 (50 g) and rules PROT and NA, all selected.</summary>
@@ -23,7 +23,7 @@ Public Class LayoutTests
         Return Text.RegularExpressions.Regex.Matches(Html, "<TR>\s*<TD").Count
     End Function
 
-    ' Issue 5: a layout on the composition copied as the designer's clipboard button does.
+    ' A layout on the composition copied as the designer's clipboard button does.
     Private Shared Function CopyWithLayout(ByVal Selection As String, ByVal ParamArray Columns() As Struc_LayoutColumn) As String
         Dim Lay As New cls_LayoutDesigner
         Lay.LayoutColumnsClear()
@@ -69,7 +69,7 @@ Public Class LayoutTests
                End Sub)
     End Sub
 
-    ' J14 through the designer as the user opens it. The steps run as a posted call inside its modal loop, so
+    ' Through the designer as the user opens it. The steps run as a posted call inside its modal loop, so
     ' the field dialog they open gets its answer from FieldAnswer; the designer is closed from a later tick.
     Private Shared FieldAnswer As Action(Of cls_PropertyBox)
 

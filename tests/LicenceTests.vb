@@ -1,4 +1,4 @@
-' J19 licence check, J20 checkout and order history, against the licence and purchase stand-in (stubs/LicenseServer),
+' Licence check, checkout and order history, against the licence and purchase stand-in (stubs/LicenseServer),
 ' which the tests start in-process on port 80.
 Public Class LicenceTests
     Private Const Email As String = "klant@example.org"

@@ -1,4 +1,4 @@
-' Issue 3: the editable list view as the program's forms use it (the edit dialogs' locked rows and Ctrl+S are
+' The editable list view as the program's forms use it (the edit dialogs' locked rows and Ctrl+S are
 ' tried in CompositionTests).
 Public Class ListViewTests
 

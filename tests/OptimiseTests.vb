@@ -1,4 +1,4 @@
-' J10 optimise to minimum / maximum with Debian's lp_solve. Composition: 100 g each of 101 Volkorenbrood (PROT 10,
+' Optimise to minimum / maximum with Debian's lp_solve. Composition: 100 g each of 101 Volkorenbrood (PROT 10,
 ' FAT 2), 103 Kaas 48+ (25, 30), 105 Pindakaas (25, 50); rules PROT at least 20 g and FAT at most 10 g.
 ' By hand, with x = multiples of the 100 g: minimum weight: both rules hold exactly with bread and cheese,
 ' 10x1 + 25x3 = 20 and 2x1 + 30x3 = 10 give x1 = 1.4, x3 = 0.24: 140 g and 24 g (164 g; bread alone needs 200 g).

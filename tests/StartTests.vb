@@ -1,4 +1,4 @@
-' J1 start, J2 product search, J8 nutrients panel: the main form as the program starts it, on the sample database.
+' Start, product search, nutrients panel: the main form as the program starts it, on the sample database.
 Public Class StartTests
 
     Private Shared Function Column(ByVal lv As ListView, ByVal col As Integer) As String()

@@ -1,4 +1,4 @@
-' J11 worksheets, J12 printing, J22 kept column widths: the program's own load/save subs (called with a path, as
+' Worksheets, printing, kept column widths: the program's own load/save subs (called with a path, as
 ' its handlers do after the file dialog), the print preview with the PDF printer, the configuration window.
 Public Class WorksheetTests
 
