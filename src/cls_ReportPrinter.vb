@@ -55,7 +55,7 @@ Public Class cls_ReportPrinter
     Dim ReportPartOrderPtr As Integer
 
     Dim ReportHeaderLines(7) As String
-    Dim ReporFooterLines(3) As String
+    Dim ReportFooterLines(3) As String
 
     Dim TotalSum1 As Single = 0
 
@@ -119,9 +119,9 @@ Public Class cls_ReportPrinter
             ReportHeaderLines(6) = Werkblad.Omschrijving1
             ReportHeaderLines(7) = ""
 
-            ReporFooterLines(1) = ""
-            ReporFooterLines(2) = "Berekend met het Nederlands voedingsstoffen bestand (NEVO) van het Rijksinstituut voor Volksgezondheid en Milieu, Bilthoven."
-            ReporFooterLines(3) = "Prireza innovative engineering, Voorbeeldstraat 1 1000 AA Voorbeeldstad Nederland, Tel. 000-000.00.00. Ook voor uw maatwerk!"
+            ReportFooterLines(1) = ""
+            ReportFooterLines(2) = "Berekend met het Nederlands voedingsstoffen bestand (NEVO) van het Rijksinstituut voor Volksgezondheid en Milieu, Bilthoven."
+            ReportFooterLines(3) = "Prireza innovative engineering, Voorbeeldstraat 1 1000 AA Voorbeeldstad Nederland, Tel. 000-000.00.00. Ook voor uw maatwerk!"
 
             ClearReportDef()
         End If
@@ -205,9 +205,9 @@ Public Class cls_ReportPrinter
             ReportHeaderLines(6) = Werkblad.Omschrijving1
             ReportHeaderLines(7) = ""
 
-            ReporFooterLines(1) = ""
-            ReporFooterLines(2) = "Berekend met het Nederlands voedingsstoffen bestand (NEVO) van het Rijksinstituut voor Volksgezondheid en Milieu, Bilthoven."
-            ReporFooterLines(3) = "Prireza innovative engineering, Voorbeeldstraat 1 1000 AA Voorbeeldstad Nederland, Tel. 000-000.00.00. Ook voor uw maatwerk!"
+            ReportFooterLines(1) = ""
+            ReportFooterLines(2) = "Berekend met het Nederlands voedingsstoffen bestand (NEVO) van het Rijksinstituut voor Volksgezondheid en Milieu, Bilthoven."
+            ReportFooterLines(3) = "Prireza innovative engineering, Voorbeeldstraat 1 1000 AA Voorbeeldstad Nederland, Tel. 000-000.00.00. Ook voor uw maatwerk!"
 
             ClearReportDef()
         End If
@@ -286,9 +286,9 @@ Public Class cls_ReportPrinter
         ReportHeaderLines(6) = Werkblad.Omschrijving1
         ReportHeaderLines(7) = ""
 
-        ReporFooterLines(1) = ""
-        ReporFooterLines(2) = "Berekend met het Nederlands voedingsstoffen bestand (NEVO) van het Rijksinstituut voor Volksgezondheid en Milieu, Bilthoven."
-        ReporFooterLines(3) = "Prireza innovative engineering, Voorbeeldstraat 1 1000 AA Voorbeeldstad Nederland, Tel. 000-000.00.00. Ook voor uw maatwerk!"
+        ReportFooterLines(1) = ""
+        ReportFooterLines(2) = "Berekend met het Nederlands voedingsstoffen bestand (NEVO) van het Rijksinstituut voor Volksgezondheid en Milieu, Bilthoven."
+        ReportFooterLines(3) = "Prireza innovative engineering, Voorbeeldstraat 1 1000 AA Voorbeeldstad Nederland, Tel. 000-000.00.00. Ook voor uw maatwerk!"
 
         ClearReportDef()
         ResetReportsToPrint()
@@ -394,7 +394,7 @@ Public Class cls_ReportPrinter
         ' footer
         yPositie = _FooterMargin
         For i As Integer = 1 To 3
-            LPrint(xPositie, yPositie, _MaxPrintWidth, ReporFooterLines(i), _DetailFont, e)
+            LPrint(xPositie, yPositie, _MaxPrintWidth, ReportFooterLines(i), _DetailFont, e)
             yPositie += x
         Next
 

@@ -410,7 +410,7 @@ Public Module mod_common
 
             Dim product_row As DataRow
 
-            Dim BlockScteenString(12) As String
+            Dim BlockScreenString(12) As String
 
             Dim tel As Integer
 
@@ -418,52 +418,52 @@ Public Module mod_common
 
                 tel = tel + 1
 
-                BlockScteenString(LvCols.Samenstelling_LogicalRow) = CStr(tel) ' Logical row, no color, no readonly
-                BlockScteenString(LvCols.Samenstelling_ProductCode) = CStr(product_row(0)) ' ProductCode text, no color, no readonly
-                BlockScteenString(LvCols.Samenstelling_Omschrijving) = CStr(product_row(1)) ' Omschrijving text, no color, no readonly
-                BlockScteenString(LvCols.Samenstelling_AantalIngesteld) = CStr(InMem_Samenstelling(i).Aantal) ' Aantal text, input color, readonly
-                BlockScteenString(LvCols.Samenstelling_HoeveelheidIngesteld) = Format(InMem_Samenstelling(i).HoeveelheidIngesteld, "0.0") ' Hoeveelheid Ingesteld, input color, readonly
-                BlockScteenString(LvCols.Samenstelling_HoeveelheidIngesteldTotaal) = Format(InMem_Samenstelling(i).HoeveelheidIngesteld * InMem_Samenstelling(i).Aantal, "0.0") ' TrueHoeveelheid Ingesteld, input color, readonly
-                BlockScteenString(LvCols.Samenstelling_HoeveelheidOptimalisatie) = Format(gfunc_Samenstelling_GetOptimValue(product_row(0)), "0.0") ' TrueHoeveelheid Optimalisatie, Output color, readonly
-                BlockScteenString(LvCols.Samenstelling_HoeveelheidOptimalisatieTotaal) = Format(gfunc_Samenstelling_GetOptimValue(product_row(0)) * InMem_Samenstelling(i).Aantal, "0.0") ' TrueHoeveelheid Optimalisatie, Output color, readonly
-                BlockScteenString(LvCols.Samenstelling_UseMin) = CStr(IIf(InMem_Samenstelling(i).UseMin, "Ja", "")) ' Gebruik Min, no color, no readonly
-                BlockScteenString(LvCols.Samenstelling_UseMax) = CStr(IIf(InMem_Samenstelling(i).UseMax, "Ja", "")) ' Gebruik Max, no color, no readonly
+                BlockScreenString(LvCols.Samenstelling_LogicalRow) = CStr(tel) ' Logical row, no color, no readonly
+                BlockScreenString(LvCols.Samenstelling_ProductCode) = CStr(product_row(0)) ' ProductCode text, no color, no readonly
+                BlockScreenString(LvCols.Samenstelling_Omschrijving) = CStr(product_row(1)) ' Omschrijving text, no color, no readonly
+                BlockScreenString(LvCols.Samenstelling_AantalIngesteld) = CStr(InMem_Samenstelling(i).Aantal) ' Aantal text, input color, readonly
+                BlockScreenString(LvCols.Samenstelling_HoeveelheidIngesteld) = Format(InMem_Samenstelling(i).HoeveelheidIngesteld, "0.0") ' Hoeveelheid Ingesteld, input color, readonly
+                BlockScreenString(LvCols.Samenstelling_HoeveelheidIngesteldTotaal) = Format(InMem_Samenstelling(i).HoeveelheidIngesteld * InMem_Samenstelling(i).Aantal, "0.0") ' TrueHoeveelheid Ingesteld, input color, readonly
+                BlockScreenString(LvCols.Samenstelling_HoeveelheidOptimalisatie) = Format(gfunc_Samenstelling_GetOptimValue(product_row(0)), "0.0") ' TrueHoeveelheid Optimalisatie, Output color, readonly
+                BlockScreenString(LvCols.Samenstelling_HoeveelheidOptimalisatieTotaal) = Format(gfunc_Samenstelling_GetOptimValue(product_row(0)) * InMem_Samenstelling(i).Aantal, "0.0") ' TrueHoeveelheid Optimalisatie, Output color, readonly
+                BlockScreenString(LvCols.Samenstelling_UseMin) = CStr(IIf(InMem_Samenstelling(i).UseMin, "Ja", "")) ' Gebruik Min, no color, no readonly
+                BlockScreenString(LvCols.Samenstelling_UseMax) = CStr(IIf(InMem_Samenstelling(i).UseMax, "Ja", "")) ' Gebruik Max, no color, no readonly
 
                 If InMem_Samenstelling(i).Min = 0 Then
-                    BlockScteenString(LvCols.Samenstelling_Min) = ""
+                    BlockScreenString(LvCols.Samenstelling_Min) = ""
                 Else
-                    BlockScteenString(LvCols.Samenstelling_Min) = Format(InMem_Samenstelling(i).Min, "0.0") ' Min, input color, readonly
+                    BlockScreenString(LvCols.Samenstelling_Min) = Format(InMem_Samenstelling(i).Min, "0.0") ' Min, input color, readonly
                 End If
 
                 If InMem_Samenstelling(i).Max = 0 Then
-                    BlockScteenString(LvCols.Samenstelling_Max) = ""
+                    BlockScreenString(LvCols.Samenstelling_Max) = ""
                 Else
-                    BlockScteenString(LvCols.Samenstelling_Max) = Format(InMem_Samenstelling(i).Max, "0.0") ' Max, input color, readonly
+                    BlockScreenString(LvCols.Samenstelling_Max) = Format(InMem_Samenstelling(i).Max, "0.0") ' Max, input color, readonly
                 End If
 
-                BlockScteenString(LvCols.Samenstelling_Eenheid) = CStr(product_row(3)) ' Eenheid, no color, readonly
+                BlockScreenString(LvCols.Samenstelling_Eenheid) = CStr(product_row(3)) ' Eenheid, no color, readonly
 
-                If BlockScteenString(LvCols.Samenstelling_AantalIngesteld) = "0" Then
-                    BlockScteenString(LvCols.Samenstelling_AantalIngesteld) = ""
+                If BlockScreenString(LvCols.Samenstelling_AantalIngesteld) = "0" Then
+                    BlockScreenString(LvCols.Samenstelling_AantalIngesteld) = ""
                 End If
 
-                If BlockScteenString(LvCols.Samenstelling_HoeveelheidIngesteld) = Format(0, "0.0") Then
-                    BlockScteenString(LvCols.Samenstelling_HoeveelheidIngesteld) = ""
+                If BlockScreenString(LvCols.Samenstelling_HoeveelheidIngesteld) = Format(0, "0.0") Then
+                    BlockScreenString(LvCols.Samenstelling_HoeveelheidIngesteld) = ""
                 End If
 
-                If BlockScteenString(LvCols.Samenstelling_HoeveelheidIngesteldTotaal) = Format(0, "0.0") Then
-                    BlockScteenString(LvCols.Samenstelling_HoeveelheidIngesteldTotaal) = ""
+                If BlockScreenString(LvCols.Samenstelling_HoeveelheidIngesteldTotaal) = Format(0, "0.0") Then
+                    BlockScreenString(LvCols.Samenstelling_HoeveelheidIngesteldTotaal) = ""
                 End If
 
-                If BlockScteenString(LvCols.Samenstelling_HoeveelheidOptimalisatie) = Format(0, "0.0") Then
-                    BlockScteenString(LvCols.Samenstelling_HoeveelheidOptimalisatie) = ""
+                If BlockScreenString(LvCols.Samenstelling_HoeveelheidOptimalisatie) = Format(0, "0.0") Then
+                    BlockScreenString(LvCols.Samenstelling_HoeveelheidOptimalisatie) = ""
                 End If
 
-                If BlockScteenString(LvCols.Samenstelling_HoeveelheidOptimalisatieTotaal) = Format(0, "0.0") Then
-                    BlockScteenString(LvCols.Samenstelling_HoeveelheidOptimalisatieTotaal) = ""
+                If BlockScreenString(LvCols.Samenstelling_HoeveelheidOptimalisatieTotaal) = Format(0, "0.0") Then
+                    BlockScreenString(LvCols.Samenstelling_HoeveelheidOptimalisatieTotaal) = ""
                 End If
 
-                Dim lvItem As New ListViewItem(BlockScteenString)
+                Dim lvItem As New ListViewItem(BlockScreenString)
                 lv_Samenstelling.Items.Add(lvItem)
 
             Next
@@ -910,7 +910,7 @@ Public Module mod_common
 
             ' Set length according to number of columns
 
-            Dim BlockScteenString(dt_nutrienten.Columns.Count) As String
+            Dim BlockScreenString(dt_nutrienten.Columns.Count) As String
 
             Dim iCountAllDataCols As Integer
             Dim iMemRow As Integer
@@ -929,11 +929,11 @@ Public Module mod_common
 
                 SetCursorInWaitState(frm_Start)
 
-                BlockScteenString(LvCols.Nutrienten_LogicalRow) = CStr(iCountAllDataCols)
-                BlockScteenString(LvCols.Nutrienten_Nutrientcode) = CStr(nut_row(4))
-                BlockScteenString(LvCols.Nutrienten_Omschrijving) = CStr(nut_row(1))
-                BlockScteenString(LvCols.Nutrienten_Hoeveelheid) = ""
-                BlockScteenString(LvCols.Nutrienten_Eenheid) = CStr(nut_row(2))
+                BlockScreenString(LvCols.Nutrienten_LogicalRow) = CStr(iCountAllDataCols)
+                BlockScreenString(LvCols.Nutrienten_Nutrientcode) = CStr(nut_row(4))
+                BlockScreenString(LvCols.Nutrienten_Omschrijving) = CStr(nut_row(1))
+                BlockScreenString(LvCols.Nutrienten_Hoeveelheid) = ""
+                BlockScreenString(LvCols.Nutrienten_Eenheid) = CStr(nut_row(2))
 
                 ' Zoek rekenregel van deze Nutrientcode
 
@@ -992,9 +992,9 @@ Public Module mod_common
                         End Try
 
                         If strProductCode <> "" Or NumOfSelectedItems = 1 Then
-                            BlockScteenString(LvCols.Nutrienten_Hoeveelheid) = Format(TotaalAnalyse, "0.00000")
+                            BlockScreenString(LvCols.Nutrienten_Hoeveelheid) = Format(TotaalAnalyse, "0.00000")
                         Else
-                            BlockScteenString(LvCols.Nutrienten_Hoeveelheid) = "nvt "
+                            BlockScreenString(LvCols.Nutrienten_Hoeveelheid) = "nvt "
                         End If
 
                         Try
@@ -1007,7 +1007,7 @@ Public Module mod_common
                         Catch ex As Exception
                         End Try
 
-                        BlockScteenString(LvCols.Nutrienten_HoeveelheidInvoerTotaal) = Format(TotaalInvoerTotaal, "0.00000")
+                        BlockScreenString(LvCols.Nutrienten_HoeveelheidInvoerTotaal) = Format(TotaalInvoerTotaal, "0.00000")
 
                         Try
                             TotaalOptimalisatie = TotaalOptimalisatie + dt_NutGehaltes_row(0) / iAnalyseGemeten * iHoeveelheidOptimalisatie
@@ -1019,7 +1019,7 @@ Public Module mod_common
                         Catch ex As Exception
                         End Try
 
-                        BlockScteenString(LvCols.Nutrienten_HoeveelheidOptimTotaal) = Format(TotaalOptimalisatieTotaal, "0.00000")
+                        BlockScreenString(LvCols.Nutrienten_HoeveelheidOptimTotaal) = Format(TotaalOptimalisatieTotaal, "0.00000")
 
                         ' Rekenregel bijwerken
 
@@ -1039,8 +1039,8 @@ Public Module mod_common
 
                 Next
 
-                gsub_Nutrienten_AddTo_slow_writer(BlockScteenString)
-                frm_Start.UpdateRekenregels(BlockScteenString)
+                gsub_Nutrienten_AddTo_slow_writer(BlockScreenString)
+                frm_Start.UpdateRekenregels(BlockScreenString)
 
                 If stoprun Then
                     Exit For
@@ -1071,17 +1071,17 @@ Public Module mod_common
 
             iCountAllDataCols = iCountAllDataCols + 1
 
-            BlockScteenString(LvCols.Nutrienten_LogicalRow) = CStr(iCountAllDataCols)
-            BlockScteenString(LvCols.Nutrienten_Nutrientcode) = "GEWICHT"
-            BlockScteenString(LvCols.Nutrienten_Omschrijving) = "Gewicht product"
+            BlockScreenString(LvCols.Nutrienten_LogicalRow) = CStr(iCountAllDataCols)
+            BlockScreenString(LvCols.Nutrienten_Nutrientcode) = "GEWICHT"
+            BlockScreenString(LvCols.Nutrienten_Omschrijving) = "Gewicht product"
             If strProductCode <> "" Or NumOfSelectedItems = 1 Then
-                BlockScteenString(LvCols.Nutrienten_Hoeveelheid) = "100"
+                BlockScreenString(LvCols.Nutrienten_Hoeveelheid) = "100"
             Else
-                BlockScteenString(LvCols.Nutrienten_Hoeveelheid) = "nvt "
+                BlockScreenString(LvCols.Nutrienten_Hoeveelheid) = "nvt "
             End If
-            BlockScteenString(LvCols.Nutrienten_HoeveelheidInvoerTotaal) = Format(iHoeveelheidInvoer, "0.00000")
-            BlockScteenString(LvCols.Nutrienten_HoeveelheidOptimTotaal) = Format(iHoeveelheidOptimalisatie, "0.00000")
-            BlockScteenString(LvCols.Nutrienten_Eenheid) = "g"
+            BlockScreenString(LvCols.Nutrienten_HoeveelheidInvoerTotaal) = Format(iHoeveelheidInvoer, "0.00000")
+            BlockScreenString(LvCols.Nutrienten_HoeveelheidOptimTotaal) = Format(iHoeveelheidOptimalisatie, "0.00000")
+            BlockScreenString(LvCols.Nutrienten_Eenheid) = "g"
 
             ' Zoek rekenregel van deze Nutrientcode
 
@@ -1100,7 +1100,7 @@ Public Module mod_common
                 InMem_Rekenregels(iMemRow).HvOptT = iHoeveelheidOptimalisatie
             End If
 
-            gsub_Nutrienten_AddTo_slow_writer(BlockScteenString)
+            gsub_Nutrienten_AddTo_slow_writer(BlockScreenString)
 
             ' Mono plays in the background and a missing file then ends the process past this Try.
             If Not stoprun AndAlso Werkblad.NotifyDatabaseReady AndAlso IO.File.Exists(AudioDbReadyFile) Then
@@ -1110,7 +1110,7 @@ Public Module mod_common
                 End Try
             End If
 
-            frm_Start.UpdateRekenregels(BlockScteenString)
+            frm_Start.UpdateRekenregels(BlockScreenString)
 
             If stoprun Then
                 LastCacheKey = ""
@@ -1190,7 +1190,7 @@ Public Module mod_common
 
         ' Set length according to number of columns
 
-        Dim BlockScteenString(dt_nutrienten.Columns.Count) As String
+        Dim BlockScreenString(dt_nutrienten.Columns.Count) As String
 
         Dim iCountAllDataCols As Integer
         Dim iMemRow As Integer
@@ -1201,11 +1201,11 @@ Public Module mod_common
 
             iCountAllDataCols = iCountAllDataCols + 1
 
-            BlockScteenString(LvCols.Nutrienten_LogicalRow) = CStr(iCountAllDataCols)
-            BlockScteenString(LvCols.Nutrienten_Nutrientcode) = CStr(nut_row(4))
-            BlockScteenString(LvCols.Nutrienten_Omschrijving) = CStr(nut_row(1))
-            BlockScteenString(LvCols.Nutrienten_Hoeveelheid) = ""
-            BlockScteenString(LvCols.Nutrienten_Eenheid) = CStr(nut_row(2))
+            BlockScreenString(LvCols.Nutrienten_LogicalRow) = CStr(iCountAllDataCols)
+            BlockScreenString(LvCols.Nutrienten_Nutrientcode) = CStr(nut_row(4))
+            BlockScreenString(LvCols.Nutrienten_Omschrijving) = CStr(nut_row(1))
+            BlockScreenString(LvCols.Nutrienten_Hoeveelheid) = ""
+            BlockScreenString(LvCols.Nutrienten_Eenheid) = CStr(nut_row(2))
 
             ' Zoek rekenregel van deze Nutrientcode
 
@@ -1264,9 +1264,9 @@ Public Module mod_common
                     End Try
 
                     If strProductCode <> "" Or NumOfSelectedItems = 1 Then
-                        BlockScteenString(LvCols.Nutrienten_Hoeveelheid) = Format(TotaalAnalyse, "0.00000")
+                        BlockScreenString(LvCols.Nutrienten_Hoeveelheid) = Format(TotaalAnalyse, "0.00000")
                     Else
-                        BlockScteenString(LvCols.Nutrienten_Hoeveelheid) = "nvt "
+                        BlockScreenString(LvCols.Nutrienten_Hoeveelheid) = "nvt "
                     End If
 
                     Try
@@ -1279,7 +1279,7 @@ Public Module mod_common
                     Catch ex As Exception
                     End Try
 
-                    BlockScteenString(LvCols.Nutrienten_HoeveelheidInvoerTotaal) = Format(TotaalInvoerTotaal, "0.00000")
+                    BlockScreenString(LvCols.Nutrienten_HoeveelheidInvoerTotaal) = Format(TotaalInvoerTotaal, "0.00000")
 
                     Try
                         TotaalOptimalisatie = TotaalOptimalisatie + dt_NutGehaltes_row(0) / iAnalyseGemeten * iHoeveelheidOptimalisatie
@@ -1291,7 +1291,7 @@ Public Module mod_common
                     Catch ex As Exception
                     End Try
 
-                    BlockScteenString(LvCols.Nutrienten_HoeveelheidOptimTotaal) = Format(TotaalOptimalisatieTotaal, "0.00000")
+                    BlockScreenString(LvCols.Nutrienten_HoeveelheidOptimTotaal) = Format(TotaalOptimalisatieTotaal, "0.00000")
 
                     If iMemRow > 0 Then
                         InMem_Rekenregels(iMemRow).HvAna = TotaalAnalyse
@@ -1328,17 +1328,17 @@ Public Module mod_common
 
         iCountAllDataCols = iCountAllDataCols + 1
 
-        BlockScteenString(LvCols.Nutrienten_LogicalRow) = CStr(iCountAllDataCols)
-        BlockScteenString(LvCols.Nutrienten_Nutrientcode) = "GEWICHT"
-        BlockScteenString(LvCols.Nutrienten_Omschrijving) = "Gewicht product"
+        BlockScreenString(LvCols.Nutrienten_LogicalRow) = CStr(iCountAllDataCols)
+        BlockScreenString(LvCols.Nutrienten_Nutrientcode) = "GEWICHT"
+        BlockScreenString(LvCols.Nutrienten_Omschrijving) = "Gewicht product"
         If strProductCode <> "" Or NumOfSelectedItems = 1 Then
-            BlockScteenString(LvCols.Nutrienten_Hoeveelheid) = "100"
+            BlockScreenString(LvCols.Nutrienten_Hoeveelheid) = "100"
         Else
-            BlockScteenString(LvCols.Nutrienten_Hoeveelheid) = "nvt "
+            BlockScreenString(LvCols.Nutrienten_Hoeveelheid) = "nvt "
         End If
-        BlockScteenString(LvCols.Nutrienten_HoeveelheidInvoerTotaal) = Format(iHoeveelheidInvoer, "0.00000")
-        BlockScteenString(LvCols.Nutrienten_HoeveelheidOptimTotaal) = Format(iHoeveelheidOptimalisatie, "0.00000")
-        BlockScteenString(LvCols.Nutrienten_Eenheid) = "g"
+        BlockScreenString(LvCols.Nutrienten_HoeveelheidInvoerTotaal) = Format(iHoeveelheidInvoer, "0.00000")
+        BlockScreenString(LvCols.Nutrienten_HoeveelheidOptimTotaal) = Format(iHoeveelheidOptimalisatie, "0.00000")
+        BlockScreenString(LvCols.Nutrienten_Eenheid) = "g"
 
         ' Zoek rekenregel van deze Nutrientcode
 
@@ -1708,44 +1708,44 @@ Public Module mod_common
 
         For i = 1 To gint_Rekenregels_LaatsteRecord
 
-            Dim BlockScteenString(10) As String
+            Dim BlockScreenString(10) As String
 
             iCountVirtualRow = iCountVirtualRow + 1
 
-            BlockScteenString(LvCols.Rekenregels_LogicalRow) = CStr(iCountVirtualRow) ' Logical row, no color, no readonly
-            BlockScteenString(LvCols.Rekenregels_Nutrientcode) = InMem_Rekenregels(i).NutrientCode ' NutrientCode text, no color, readonly
-            BlockScteenString(LvCols.Rekenregels_Omschrijving) = InMem_Rekenregels(i).Omschrijving ' Omschrijving text, no color, no readonly
-            BlockScteenString(LvCols.Rekenregels_Min) = IIf(InMem_Rekenregels(i).Min = 0, "", "" & InMem_Rekenregels(i).Min) ' Min, input color, readonly
-            BlockScteenString(LvCols.Rekenregels_UseMin) = IIf(InMem_Rekenregels(i).UseMin, "Ja", "") ' Gebruik Min, no color, no readonly
-            BlockScteenString(LvCols.Rekenregels_Max) = IIf(InMem_Rekenregels(i).Max = 0, "", "" & InMem_Rekenregels(i).Max) ' Max, input color, readonly
-            BlockScteenString(LvCols.Rekenregels_UseMax) = IIf(InMem_Rekenregels(i).UseMax, "Ja", "") ' Gebruik Max, no color, no readonly
+            BlockScreenString(LvCols.Rekenregels_LogicalRow) = CStr(iCountVirtualRow) ' Logical row, no color, no readonly
+            BlockScreenString(LvCols.Rekenregels_Nutrientcode) = InMem_Rekenregels(i).NutrientCode ' NutrientCode text, no color, readonly
+            BlockScreenString(LvCols.Rekenregels_Omschrijving) = InMem_Rekenregels(i).Omschrijving ' Omschrijving text, no color, no readonly
+            BlockScreenString(LvCols.Rekenregels_Min) = IIf(InMem_Rekenregels(i).Min = 0, "", "" & InMem_Rekenregels(i).Min) ' Min, input color, readonly
+            BlockScreenString(LvCols.Rekenregels_UseMin) = IIf(InMem_Rekenregels(i).UseMin, "Ja", "") ' Gebruik Min, no color, no readonly
+            BlockScreenString(LvCols.Rekenregels_Max) = IIf(InMem_Rekenregels(i).Max = 0, "", "" & InMem_Rekenregels(i).Max) ' Max, input color, readonly
+            BlockScreenString(LvCols.Rekenregels_UseMax) = IIf(InMem_Rekenregels(i).UseMax, "Ja", "") ' Gebruik Max, no color, no readonly
             If lv_samenstelling.Items.Count > 1 And Not (Start_CurrentControlFocus = Panels_Start.Producten_Panel) Then
-                BlockScteenString(LvCols.Rekenregels_HvAna) = "nvt "
+                BlockScreenString(LvCols.Rekenregels_HvAna) = "nvt "
             Else
-                BlockScteenString(LvCols.Rekenregels_HvAna) = Format(InMem_Rekenregels(i).HvAna, "0.00")
+                BlockScreenString(LvCols.Rekenregels_HvAna) = Format(InMem_Rekenregels(i).HvAna, "0.00")
             End If
-            BlockScteenString(LvCols.Rekenregels_HvUsrT) = Format(InMem_Rekenregels(i).HvUsrT, "0.00") ' Ingestelde hoeveelheid, input color, readonly
-            BlockScteenString(LvCols.Rekenregels_HvOptT) = Format(InMem_Rekenregels(i).HvOptT, "0.00") ' HoevOpt, output color, readonly
-            BlockScteenString(LvCols.Rekenregels_Eenheid) = InMem_Rekenregels(i).Eenheid ' Eenheid, no color, readonly
+            BlockScreenString(LvCols.Rekenregels_HvUsrT) = Format(InMem_Rekenregels(i).HvUsrT, "0.00") ' Ingestelde hoeveelheid, input color, readonly
+            BlockScreenString(LvCols.Rekenregels_HvOptT) = Format(InMem_Rekenregels(i).HvOptT, "0.00") ' HoevOpt, output color, readonly
+            BlockScreenString(LvCols.Rekenregels_Eenheid) = InMem_Rekenregels(i).Eenheid ' Eenheid, no color, readonly
 
-            If BlockScteenString(LvCols.Rekenregels_HvAna) = Format(0, "0.00") Then
-                BlockScteenString(LvCols.Rekenregels_HvAna) = ""
-            End If
-
-            If BlockScteenString(LvCols.Rekenregels_HvOptT) = Format(0, "0.00") Then
-                BlockScteenString(LvCols.Rekenregels_HvOptT) = ""
+            If BlockScreenString(LvCols.Rekenregels_HvAna) = Format(0, "0.00") Then
+                BlockScreenString(LvCols.Rekenregels_HvAna) = ""
             End If
 
-            If BlockScteenString(LvCols.Rekenregels_Eenheid) = Format(0, "0.00") Then
-                BlockScteenString(LvCols.Rekenregels_Eenheid) = ""
+            If BlockScreenString(LvCols.Rekenregels_HvOptT) = Format(0, "0.00") Then
+                BlockScreenString(LvCols.Rekenregels_HvOptT) = ""
+            End If
+
+            If BlockScreenString(LvCols.Rekenregels_Eenheid) = Format(0, "0.00") Then
+                BlockScreenString(LvCols.Rekenregels_Eenheid) = ""
             End If
 
             If InMem_Rekenregels(i).NutrientCode = "GEWICHT" Then
                 ' Geeft aan dat het de rekenregel GEWICHT betreft
-                BlockScteenString(LvCols.Rekenregels_HvAna) = "nvt "
+                BlockScreenString(LvCols.Rekenregels_HvAna) = "nvt "
             End If
 
-            Dim lvItem As New ListViewItem(BlockScteenString)
+            Dim lvItem As New ListViewItem(BlockScreenString)
             lv.Items.Add(lvItem)
 
         Next i
