@@ -1559,11 +1559,11 @@ Public Class cls_LayoutDesigner
                             'Create indexed filter data expression
                             '*****************************************************************************************************
                             Dim strSelection As String = Layout_Globaal.SelectieExpressie
-                            ' The selection expression is passed through StripAllReamrks and
+                            ' The selection expression is passed through StripAllRemarks and
                             ' MultipleLinesToOne before use. Evaluate_DataEncoded_TR then also
                             ' turns line breaks into spaces, because the expression is placed
                             ' after a single-line If.
-                            strSelection = cls_VBCol.StripAllReamrks(strSelection)
+                            strSelection = cls_VBCol.StripAllRemarks(strSelection)
                             strSelection = cls_VBCol.MultipleLinesToOne(strSelection)
 
                             ' The template is removed here and only comes back through the filter
@@ -2152,7 +2152,7 @@ Public Class cls_LayoutDesigner
         Dim d As String = Layout_Velden(iLayPtr).LinkExpressie
 
         Dim li As New cls_VBColorizer
-        d = li.StripAllReamrks(d)
+        d = li.StripAllRemarks(d)
         ' The expression is put after a single-line If, so all line breaks become spaces.
         d = Trim(Replace(d, vbCrLf, "  "))
         d = Trim(Replace(d, Chr(13), " "))

@@ -78,7 +78,7 @@ Public Class cls_VBColorizer
         Return 0
     End Function
 
-    Public Function StripAllReamrks(ByVal strTextBlock As String) As String
+    Public Function StripAllRemarks(ByVal strTextBlock As String) As String
         Dim strText As String = strTextBlock, strResult As String = ""
         Dim strCurrentRow As String
         ' CRLF has to be replaced before CR and LF alone, or one CRLF would become two line
@@ -105,7 +105,7 @@ Public Class cls_VBColorizer
     End Function
 
     Public Function MultipleLinesToOne(ByVal strTextBlock) As String
-        ' This uses the same replacement order as StripAllReamrks, so each line break of any kind
+        ' This uses the same replacement order as StripAllRemarks, so each line break of any kind
         ' becomes one space. Example: "a" & vbCrLf & "b" & vbLf & "c" gives "a b c". The parameter
         ' has no type and is converted with CStr.
         Return Replace(Replace(Replace(Replace(CStr(strTextBlock), vbCrLf, "@@newline@@"), vbCr, "@@newline@@"), vbLf, "@@newline@@"), "@@newline@@", " ")
@@ -1161,7 +1161,7 @@ gotProc:
         Dim strCurrentRow As String = ""
         Dim CurrentToken As String = ""
         Dim CurrentProcName As String = ""
-        Dim strReamrk As String = ""
+        Dim strRemark As String = ""
         Dim strCurrentRowLeft As String = ""
         Dim intRemark As Integer = 0
         Dim CurrentRowIndex As Integer = 0
@@ -1177,7 +1177,7 @@ gotProc:
             CurrentRowIndex = CurrentRowIndex + 1
             intRemark = FindRemark(strCurrentRow)
             If intRemark > 0 Then
-                strReamrk = Trim(Mid(strCurrentRow, intRemark + 1))
+                strRemark = Trim(Mid(strCurrentRow, intRemark + 1))
                 strCurrentRowLeft = Trim(Left(strCurrentRow, intRemark - 1))
             End If
             CurrentToken = Trim(LCase(LeftDeli(strCurrentRow, " ")))
