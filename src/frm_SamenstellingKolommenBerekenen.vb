@@ -211,7 +211,7 @@ Public Class frm_SamenstellingKolommenBerekenen
         ' The configured window name is appended to the key passed to SetColorOfLV.
         Call SetColorOfLV(uctl_lv_results, "Venster:Algemeen:" & Venster)
     End Sub
-    Private Sub ResetToIntial()
+    Private Sub ResetToInitial()
         ' RekenModi 1 matches tab 0, which is selected below. Setting SelectedIndex in code raises
         ' tabc_math_Click only when the index changes, and that handler keeps the two in step.
         RekenModi = 1
@@ -236,11 +236,11 @@ Public Class frm_SamenstellingKolommenBerekenen
 
     Private Sub frm_samenstelling_colcalc_Load(sender As Object, e As EventArgs) Handles Me.Load
         Call SetColors()
-        ' The selection is saved before ResetToIntial restores it. It must also be saved before
+        ' The selection is saved before ResetToInitial restores it. It must also be saved before
         ' SetupLv, which selects every row when chkSelAll is set.
         Call SaveSamenstellingSelection()
 
-        Call ResetToIntial()
+        Call ResetToInitial()
 
         Call SetupLv()
     End Sub
@@ -325,7 +325,7 @@ Public Class frm_SamenstellingKolommenBerekenen
             ' % gives 10 × 50 / 100 = 5, a 500 g target.
             totaalOriginal = percentage * totIn / 100
 
-            Dim totaalNaarAndereNaam As Double = 0
+            Dim totaalBerekend As Double = 0
 
             ' verhouding van procentueel nu
 
@@ -340,10 +340,10 @@ Public Class frm_SamenstellingKolommenBerekenen
                 tmpBerekend(i, 2) = tmpBerekend(i, 1) / percentage
                 tmpBerekend(i, 3) = tmpBerekend(i, 2) * totaalOriginal
                 uctl_lv_results.Items(i).SubItems(5).Text = Format((tmpBerekend(i, 3)) / CDbl(uctl_lv_results.Items(i).SubItems(3).Text), "0.0")
-                totaalNaarAndereNaam += CDbl(Format(CDbl(uctl_lv_results.Items(i).SubItems(5).Text) * CDbl(uctl_lv_results.Items(i).SubItems(3).Text), "0.0"))
+                totaalBerekend += CDbl(Format(CDbl(uctl_lv_results.Items(i).SubItems(5).Text) * CDbl(uctl_lv_results.Items(i).SubItems(3).Text), "0.0"))
             Next
 
-            lblTotaalBerekend.Text = Format(totaalNaarAndereNaam, "0.0")
+            lblTotaalBerekend.Text = Format(totaalBerekend, "0.0")
         Catch ex As Exception
             MsgBox("De berekening kan niet worden gemaakt." & vbNewLine & vbNewLine &
                    "Controleer uw invoer.", , "Niet oplosbaar")
@@ -452,7 +452,7 @@ Public Class frm_SamenstellingKolommenBerekenen
     End Sub
     Private Sub btnReset_Click(sender As Object, e As EventArgs) Handles btnReset.Click
         ' reset alle gegevens
-        Call ResetToIntial()                          ' restore initial selection state
+        Call ResetToInitial()                          ' restore initial selection state
 
         Call SetupLv()
 
