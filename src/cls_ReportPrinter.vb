@@ -467,7 +467,7 @@ Public Class cls_ReportPrinter
                     HdColName = ReportDefs(i).HeaderText
                     ColSize = ReportDefs(i).ColSize
 
-                    If ReportDefs(i).Allign = 0 Then
+                    If ReportDefs(i).Align = 0 Then
                         LPrint(xPositie, yPositie, ColSize, HdColName, _ColHeader, e)
                     Else
                         RPrint(xPositie, yPositie, ColSize, HdColName, _ColHeader, e)
@@ -571,7 +571,7 @@ Public Class cls_ReportPrinter
                         End If
 
                         ColSize = ReportDefs(i).ColSize
-                        If ReportDefs(i).Allign = 0 Then
+                        If ReportDefs(i).Align = 0 Then
                             LPrint(xPositie, yPositie, ColSize, DtlData, _DetailFont, e)
                         Else
                             RPrint(xPositie, yPositie, ColSize, DtlData, _DetailFont, e)
@@ -603,7 +603,7 @@ Public Class cls_ReportPrinter
 
                                 Dim Txt As String = Format(TotalSum1, ReportProperties(Cnt).FmtTotalID1)
 
-                                If ReportDefs(i).Allign = 0 Then
+                                If ReportDefs(i).Align = 0 Then
                                     LPrint(yp, yPositie, ReportDefs(i).ColSize, Txt, _DetailFont, e)
                                 Else
                                     RPrint(yp, yPositie, ReportDefs(i).ColSize, Txt, _DetailFont, e)
@@ -680,10 +680,10 @@ Public Class cls_ReportPrinter
     End Sub
 
     ''' <summary>
-    ''' Allign 0 means left aligned, any other value right aligned. FieldIndex and FieldIndex1 are
+    ''' Align 0 means left aligned, any other value right aligned. FieldIndex and FieldIndex1 are
     ''' subitem indexes in the list view of the report's data source.
     ''' </summary>
-    Public Sub AddReportDef(ReportNo As Integer, HeaderText As String, ColSize As Integer, Allign As Integer, FieldIndex As Integer, Optional FieldIndex1 As Integer = -1)
+    Public Sub AddReportDef(ReportNo As Integer, HeaderText As String, ColSize As Integer, Align As Integer, FieldIndex As Integer, Optional FieldIndex1 As Integer = -1)
         If Trim(HeaderText) = "" Then
             HeaderText = " "
         End If
@@ -692,7 +692,7 @@ Public Class cls_ReportPrinter
         ReportDefs(ReportDefsPtr).HeaderText = HeaderText
         ReportDefs(ReportDefsPtr).ReportNo = ReportNo
         ReportDefs(ReportDefsPtr).ColSize = ColSize
-        ReportDefs(ReportDefsPtr).Allign = Allign
+        ReportDefs(ReportDefsPtr).Align = Align
         ReportDefs(ReportDefsPtr).FieldIndex = FieldIndex
         ReportDefs(ReportDefsPtr).FieldIndex1 = FieldIndex1
 

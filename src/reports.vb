@@ -140,7 +140,7 @@ Public Module mod_common
         Dim ReportNo As Integer
         Dim HeaderText As String
         Dim ColSize As Integer
-        Dim Allign As Integer
+        Dim Align As Integer
         Dim FieldIndex As Integer
         Dim FieldIndex1 As Integer
     End Structure
