@@ -40,7 +40,7 @@ Public Class CompositionTests
     Private Shared Function Total(ByVal Nutrient As String) As Double
         Raise(TORVIBEX.My.MyProject.Forms.frm_Start.tool_Samenstelling, "OnClick", EventArgs.Empty)
         Jobs.NutrientsWritten()
-        Return CDbl(TORVIBEX.My.MyProject.Forms.frm_Start.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Nutrient).SubItems(4).Text)
+        Return CDbl(TORVIBEX.My.MyProject.Forms.frm_Start.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(LvCols.Nutrienten_Nutrientcode).Text = Nutrient).SubItems(LvCols.Nutrienten_HoeveelheidInvoerTotaal).Text)
     End Function
 
     <Fact>
@@ -63,14 +63,14 @@ Public Class CompositionTests
                    Jobs.NewWorksheet()
                    Jobs.AddProduct("101")
                    Werkblad.Gewijzigd = False
-                   lv.SetNav(7)
+                   lv.SetNav(LvCols.Samenstelling_UseMin)
                    Jobs.Press(lv, Keys.Space)
-                   Assert.Equal("Ja", lv.Items(0).SubItems(7).Text)
+                   Assert.Equal("Ja", lv.Items(0).SubItems(LvCols.Samenstelling_UseMin).Text)
                    Assert.True(InMem_Samenstelling(1).UseMin)
                    Assert.True(Werkblad.Gewijzigd)
-                   MenuOnCell(lv, 0, 9, "Ja")
+                   MenuOnCell(lv, 0, LvCols.Samenstelling_UseMax, "Ja")
                    Assert.True(InMem_Samenstelling(1).UseMax)
-                   MenuOnCell(lv, 0, 7, "Nee")
+                   MenuOnCell(lv, 0, LvCols.Samenstelling_UseMin, "Nee")
                    Assert.False(InMem_Samenstelling(1).UseMin)
                End Sub)
     End Sub
@@ -102,7 +102,7 @@ Public Class CompositionTests
                    Assert.Equal(6, Row)
                    Assert.False(TORVIBEX.My.MyProject.Forms.frm_Samenstelling_Wijzigen.Visible)
                    Assert.Equal(150.0, InMem_Samenstelling(1).HoeveelheidIngesteld)
-                   Assert.Equal("150.0", f.uctl_lv_Samenstelling.Items(0).SubItems(4).Text)
+                   Assert.Equal("150.0", f.uctl_lv_Samenstelling.Items(0).SubItems(LvCols.Samenstelling_HoeveelheidIngesteld).Text)
                    Assert.True(Werkblad.Gewijzigd)
                    ' HvUsrOptT keeps its value; the unit belongs in the Eenheid row
                    Assert.Equal("0", TORVIBEX.My.MyProject.Forms.frm_Samenstelling_Wijzigen.Lv_Samenstelling_Vertical.Items(11).SubItems(2).Text)
@@ -116,7 +116,7 @@ Public Class CompositionTests
                    Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
                    Jobs.NewWorksheet()
                    Jobs.AddProduct("101")
-                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "100")
+                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, LvCols.Samenstelling_HoeveelheidIngesteld, "100")
                    Jobs.AddProduct("107")
                    SelectCode(f.uctl_lv_producten, "103")
                    f.uctl_lv_Samenstelling.ItemSelectAndFocus(0)
@@ -126,7 +126,7 @@ Public Class CompositionTests
                                   Yes(Sub() CType(d, frm_Samenstelling_Wijzigen).tool_Annuleren.PerformClick())
                               End Sub, Sub() f.tool_Samenstelling_Wijzigen.PerformClick())
                    Assert.Equal({"103", "107"}, Codes(f.uctl_lv_Samenstelling))
-                   Assert.Equal("Kaas 48+", f.uctl_lv_Samenstelling.Items(0).SubItems(2).Text)
+                   Assert.Equal("Kaas 48+", f.uctl_lv_Samenstelling.Items(0).SubItems(LvCols.Samenstelling_Omschrijving).Text)
                    Assert.Equal(100.0, InMem_Samenstelling(1).HoeveelheidIngesteld)
                    Assert.True(Werkblad.Gewijzigd)
                    WithDialog(Sub(d) Yes(Sub() CType(d, frm_Samenstelling_Wijzigen).tool_Verwijderen.PerformClick()),
@@ -168,11 +168,11 @@ Public Class CompositionTests
                    Dim lv = f.uctl_lv_Samenstelling
                    Jobs.NewWorksheet()
                    Jobs.AddProduct("101")
-                   Jobs.TypeInCell(lv, 4, "100")
-                   lv.SetNav(7)
+                   Jobs.TypeInCell(lv, LvCols.Samenstelling_HoeveelheidIngesteld, "100")
+                   lv.SetNav(LvCols.Samenstelling_UseMin)
                    Jobs.Press(lv, Keys.Space)
                    Jobs.AddProduct("103")
-                   Jobs.TypeInCell(lv, 4, "300")
+                   Jobs.TypeInCell(lv, LvCols.Samenstelling_HoeveelheidIngesteld, "300")
                    Dim Results As New List(Of String)
                    WithDialog(Sub(d)
                                                Dim k = CType(d, frm_SamenstellingKolommenBerekenen)
@@ -237,12 +237,12 @@ Public Class CompositionTests
                    Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
                    Jobs.NewWorksheet()
                    Jobs.AddProduct("101")
-                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "100")
+                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, LvCols.Samenstelling_HoeveelheidIngesteld, "100")
                    SelectCode(f.uctl_lv_producten, "105")
-                   Yes(Sub() MenuOnCell(f.uctl_lv_Samenstelling, 0, 1, "Vervangen met 105"))
+                   Yes(Sub() MenuOnCell(f.uctl_lv_Samenstelling, 0, LvCols.Samenstelling_ProductCode, "Vervangen met 105"))
                    Assert.Equal("105", InMem_Samenstelling(1).ProductCode)
                    Assert.Equal(100.0, InMem_Samenstelling(1).HoeveelheidIngesteld)
-                   Assert.Equal("Pindakaas", f.uctl_lv_Samenstelling.Items(0).SubItems(2).Text)
+                   Assert.Equal("Pindakaas", f.uctl_lv_Samenstelling.Items(0).SubItems(LvCols.Samenstelling_Omschrijving).Text)
                    Assert.Equal(25.0, Total("PROT"), 5)
                End Sub)
     End Sub
@@ -259,14 +259,14 @@ Public Class CompositionTests
                    SelectCode(f.uctl_Lv_Nutrienten, "FAT")
                    f.tool_Regels_Add_Nutrient.PerformClick()
                    Assert.Equal({"PROT", "FAT"}, Codes(lv))
-                   Jobs.TypeInCell(lv, 3, "20")
+                   Jobs.TypeInCell(lv, LvCols.Rekenregels_Min, "20")
                    Assert.Equal(20.0, InMem_Rekenregels(2).Min)
                    Werkblad.Gewijzigd = False
-                   lv.SetNav(4)
+                   lv.SetNav(LvCols.Rekenregels_UseMin)
                    Jobs.Press(lv, Keys.Space)
                    Assert.True(InMem_Rekenregels(2).UseMin)
                    Assert.True(Werkblad.Gewijzigd)
-                   MenuOnCell(lv, 1, 6, "Ja")
+                   MenuOnCell(lv, 1, LvCols.Rekenregels_UseMax, "Ja")
                    Assert.True(InMem_Rekenregels(2).UseMax)
                    Werkblad.Gewijzigd = False
                    f.tool_regels_moveup.PerformClick()
@@ -311,7 +311,7 @@ Public Class CompositionTests
                    Assert.False(TORVIBEX.My.MyProject.Forms.frm_Rekenregels_Wijzigen.Visible)
                    Assert.Equal({15.0, 600.0}, {InMem_Rekenregels(1).Min, InMem_Rekenregels(1).Max})
                    Assert.Equal({True, False}, {InMem_Rekenregels(1).UseMin, InMem_Rekenregels(1).UseMax})
-                   Assert.Equal("Ja", f.uctl_lv_Rekenregels.Items(0).SubItems(4).Text)
+                   Assert.Equal("Ja", f.uctl_lv_Rekenregels.Items(0).SubItems(LvCols.Rekenregels_UseMin).Text)
                    Assert.True(Werkblad.Gewijzigd)
                    WithDialog(Sub(d) Yes(Sub() CType(d, frm_Rekenregels_Wijzigen).tool_Verwijderen.PerformClick()),
                               Sub() f.tool_Optimalisatie_Wijzigen.PerformClick())

@@ -30,7 +30,7 @@ Public Class DatabaseTests
                    Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
                    Jobs.NewWorksheet()
                    Jobs.AddProduct("101")
-                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "100")
+                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, LvCols.Samenstelling_HoeveelheidIngesteld, "100")
                    f.ActiveControl = f.uctl_lv_Samenstelling
                    Jobs.ClickRows(f.uctl_lv_Samenstelling, 0)
                    Jobs.NutrientsWritten()
@@ -39,7 +39,7 @@ Public Class DatabaseTests
                    Try
                        f.cmi_Database.PerformClick()
                        Jobs.NutrientsWritten()
-                       Assert.Equal(12.0, CDbl(f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(1).Text = "PROT").SubItems(4).Text), 5)
+                       Assert.Equal(12.0, CDbl(f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).Single(Function(i) i.SubItems(LvCols.Nutrienten_Nutrientcode).Text = "PROT").SubItems(LvCols.Nutrienten_HoeveelheidInvoerTotaal).Text), 5)
                    Finally
                        Ui.DialogHandler = Jobs.PickFile(Sample)
                        f.cmi_Database.PerformClick()

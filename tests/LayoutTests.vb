@@ -6,12 +6,12 @@ Public Class LayoutTests
         Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
         Jobs.NewWorksheet()
         Jobs.AddProduct("101")
-        Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "200")
+        Jobs.TypeInCell(f.uctl_lv_Samenstelling, LvCols.Samenstelling_HoeveelheidIngesteld, "200")
         Jobs.AddProduct("107")
-        Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "50")
+        Jobs.TypeInCell(f.uctl_lv_Samenstelling, LvCols.Samenstelling_HoeveelheidIngesteld, "50")
         Jobs.NutrientsWritten()
         For Each Code In {"PROT", "NA"}
-            f.uctl_Lv_Nutrienten.ItemSelectAndFocus(f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Code).Index)
+            f.uctl_Lv_Nutrienten.ItemSelectAndFocus(f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(LvCols.Nutrienten_Nutrientcode).Text = Code).Index)
             f.tool_Regels_Add_Nutrient.PerformClick()
         Next
         For Each Row As ListViewItem In f.uctl_lv_Rekenregels.Items.Cast(Of ListViewItem).Concat(f.uctl_lv_Samenstelling.Items.Cast(Of ListViewItem))

@@ -12,13 +12,13 @@ Public Class ListViewTests
                    Dim Counter As EventHandler = Sub(s, e) Count += 1
                    AddHandler lv.EditBoxChanged, Counter
                    Try
-                       Jobs.TypeInCell(lv, 3, "2")
+                       Jobs.TypeInCell(lv, LvCols.Samenstelling_AantalIngesteld, "2")
                        lv.DeactivateEditMode()
                    Finally
                        RemoveHandler lv.EditBoxChanged, Counter
                    End Try
                    Assert.Equal(1, Count)
-                   Assert.Equal("2", lv.Items(0).SubItems(3).Text)
+                   Assert.Equal("2", lv.Items(0).SubItems(LvCols.Samenstelling_AantalIngesteld).Text)
                    Assert.Equal(2.0, InMem_Samenstelling(1).Aantal)
                End Sub)
     End Sub
@@ -29,9 +29,9 @@ Public Class ListViewTests
                    Dim lv = TORVIBEX.My.MyProject.Forms.frm_Start.uctl_lv_Samenstelling
                    Jobs.NewWorksheet()
                    Jobs.AddProduct("101")
-                   lv.ActivateEditMode(2)
+                   lv.ActivateEditMode(LvCols.Samenstelling_Omschrijving)
                    Assert.False(lv.IsInEditMode)
-                   Assert.Equal(2, lv.GetEditBoxSubItemIndex)
+                   Assert.Equal(LvCols.Samenstelling_Omschrijving, lv.GetEditBoxSubItemIndex)
                End Sub)
     End Sub
 
@@ -43,14 +43,14 @@ Public Class ListViewTests
                    Jobs.AddProduct("101")
                    Jobs.AddProduct("103")
                    lv.ItemSelectAndFocus(0)
-                   Jobs.TypeInCell(lv, 4, "50")
+                   Jobs.TypeInCell(lv, LvCols.Samenstelling_HoeveelheidIngesteld, "50")
                    Assert.Equal(1, lv.SelectedItems(0).Index)
                    Assert.True(lv.IsInEditMode)
                    Jobs.Press(lv.Controls.OfType(Of TextBox).First, Keys.Up)
                    Assert.Equal(0, lv.SelectedItems(0).Index)
                    Jobs.Press(lv.Controls.OfType(Of TextBox).First, Keys.Down)
                    Assert.Equal(1, lv.SelectedItems(0).Index)
-                   Assert.Equal(4, lv.GetEditBoxSubItemIndex)
+                   Assert.Equal(LvCols.Samenstelling_HoeveelheidIngesteld, lv.GetEditBoxSubItemIndex)
                End Sub)
     End Sub
 
@@ -62,7 +62,7 @@ Public Class ListViewTests
                    Dim lv = TORVIBEX.My.MyProject.Forms.frm_Start.uctl_lv_Samenstelling
                    Jobs.NewWorksheet()
                    Jobs.AddProduct("101")
-                   lv.ActivateEditMode(4)
+                   lv.ActivateEditMode(LvCols.Samenstelling_HoeveelheidIngesteld)
                    Dim Box As TextBox = lv.Controls.OfType(Of TextBox).First
                    Dim Bar = CType(GetType(ListView).GetField("h_scroll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lv), ScrollBar)
                    Bar.Value = 400

@@ -24,7 +24,7 @@ Public Class OptimiseTests
     ''' <summary>Adds the nutrient's rule with the rules list's button, types the bound and switches it on.</summary>
     Private Shared Sub Rule(ByVal f As frm_Start, ByVal Nutrient As String, ByVal Col As Integer, ByVal Value As String)
         Jobs.NutrientsWritten()
-        f.uctl_Lv_Nutrienten.ItemSelectAndFocus(f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Nutrient).Index)
+        f.uctl_Lv_Nutrienten.ItemSelectAndFocus(f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(LvCols.Nutrienten_Nutrientcode).Text = Nutrient).Index)
         f.tool_Regels_Add_Nutrient.PerformClick()
         Jobs.TypeInCell(f.uctl_lv_Rekenregels, Col, Value)
         Jobs.TypeInCell(f.uctl_lv_Rekenregels, Col + 1, "Ja")

@@ -33,14 +33,14 @@ Public Class StartTests
                    Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
                    Jobs.NewWorksheet()
                    Jobs.AddProduct("101")
-                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "200")
+                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, LvCols.Samenstelling_HoeveelheidIngesteld, "200")
                    Jobs.AddProduct("107")
-                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "100")
+                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, LvCols.Samenstelling_HoeveelheidIngesteld, "100")
                    f.ActiveControl = f.uctl_lv_Samenstelling
                    Jobs.ClickRows(f.uctl_lv_Samenstelling, 0, 1)
                    Jobs.NutrientsWritten()
                    ' PROT: 200 g x 10 / 100 + 100 g x 6 / 50; NA: 200 x 400 / 100 + 100 x 70 / 50
-                   Dim Totals = f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.SubItems(1).Text, Function(i) i.SubItems(4).Text)
+                   Dim Totals = f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).ToDictionary(Function(i) i.SubItems(LvCols.Nutrienten_Nutrientcode).Text, Function(i) i.SubItems(LvCols.Nutrienten_HoeveelheidInvoerTotaal).Text)
                    Assert.Equal(32.0, CDbl(Totals("PROT")), 5)
                    Assert.Equal(940.0, CDbl(Totals("NA")), 5)
                    Assert.False(Totals.ContainsKey("ALC"))

@@ -12,12 +12,12 @@ Public Class WorksheetTests
                    Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
                    Jobs.NewWorksheet()
                    Jobs.AddProduct("101")
-                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, 4, "200")
+                   Jobs.TypeInCell(f.uctl_lv_Samenstelling, LvCols.Samenstelling_HoeveelheidIngesteld, "200")
                    Jobs.AddProduct("107")
                    Jobs.NutrientsWritten()
                    For Each Code In {"PROT", "FOL"}
                        f.uctl_Lv_Nutrienten.SelectedItems.Clear()
-                       f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Code).Selected = True
+                       f.uctl_Lv_Nutrienten.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(LvCols.Nutrienten_Nutrientcode).Text = Code).Selected = True
                        f.tool_Regels_Add_Nutrient.PerformClick()
                    Next
                    Ui.DialogHandler = Sub(d)
