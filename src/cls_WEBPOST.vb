@@ -102,8 +102,8 @@ Public Class cls_WEBPOST
             mBeginBoundary = Value
             ' ContentBoundary must be set before EndingBoundary, which is built from it. For
             ' example, "BNDRYab" gives "--BNDRYab" and then "--BNDRYab--".
-            ContentBoundary = Convert.ToString("--") & BeginBoundary
-            EndingBoundary = ContentBoundary & Convert.ToString("--")
+            ContentBoundary = "--" & BeginBoundary
+            EndingBoundary = ContentBoundary & "--"
         End Set
     End Property
 #End Region
@@ -182,7 +182,7 @@ Public Class cls_WEBPOST
                 oRequest.Method = "POST"
                 ' The header carries the bare boundary, while body parts use ContentBoundary with
                 ' the "--" prefix.
-                oRequest.ContentType = Convert.ToString("multipart/form-data; boundary=") & BeginBoundary
+                oRequest.ContentType = "multipart/form-data; boundary=" & BeginBoundary
 
                 If mFilename <> "" Then
                     '==pre-attached
@@ -293,14 +293,14 @@ Public Class cls_WEBPOST
 
         ' The part name is always "file1" and the content type always text/xml, whatever the file
         ' holds.
-        Return Convert.ToString(ContentBoundary & Convert.ToString(vbCrLf)) & _
+        Return ContentBoundary & vbCrLf & _
                "Content-Disposition: form-data; name=" & Chr(34) & "file1" & Chr(34) & "; filename=" & Chr(34) & Path.GetFileName(strFilename) & Chr(34) & vbCrLf & _
                "Content-type: " & "text/xml" & vbCrLf & vbCrLf
     End Function
 
     Function MultipartTrailer_get() As String
         ' The leading CRLF ends the file content before the closing boundary.
-        Return Convert.ToString(vbCrLf) & EndingBoundary
+        Return vbCrLf & EndingBoundary
     End Function
 
     Function Formfields_get() As String
@@ -310,7 +310,7 @@ Public Class cls_WEBPOST
         While oEnumerator.MoveNext
             ' Hashtable enumeration order is unspecified, so fields may be sent in any order. Keys
             ' and values are inserted without escaping.
-            strfields += ContentBoundary & Convert.ToString(vbCrLf) & _
+            strfields += ContentBoundary & vbCrLf & _
                                "Content-Disposition: form-data; name=" & Chr(34) & oEnumerator.Key & Chr(34) & vbCrLf & vbCrLf & _
                                oEnumerator.Value & vbCrLf
         End While
