@@ -110,7 +110,7 @@ Public Class frm_Configuratie
         ' GetInteger's Integer is turned into text here. A stored 0 and a missing key both read as
         ' "0", and both are replaced by the cls_ReportPrinter default, so a margin of 0 is never
         ' shown.
-        avalue = Config.GetInteger(sectie, sleutel, CInt("0"))
+        avalue = Config.GetInteger(sectie, sleutel, 0)
         If avalue = "0" Then
             RP = New cls_ReportPrinter
             avalue = "" & RP.HeaderMargin
@@ -128,7 +128,7 @@ Public Class frm_Configuratie
         sectie = "Printing"
         sleutel = "LeftMargin"
         omschr = "Pagina linker marge"
-        avalue = Config.GetInteger(sectie, sleutel, CInt("0"))
+        avalue = Config.GetInteger(sectie, sleutel, 0)
         If avalue = "0" Then
             RP = New cls_ReportPrinter
             avalue = "" & RP.LeftMargin
@@ -144,7 +144,7 @@ Public Class frm_Configuratie
         sectie = "Printing"
         sleutel = "MaxPrintWidth"
         omschr = "Breedte afdrukvlak"
-        avalue = Config.GetInteger(sectie, sleutel, CInt("0"))
+        avalue = Config.GetInteger(sectie, sleutel, 0)
         If avalue = "0" Then
             RP = New cls_ReportPrinter
             avalue = "" & RP.MaxPrintWidth
@@ -160,7 +160,7 @@ Public Class frm_Configuratie
         sectie = "Printing"
         sleutel = "FooterMargin"
         omschr = "Pagina voet marge"
-        avalue = Config.GetInteger(sectie, sleutel, CInt("0"))
+        avalue = Config.GetInteger(sectie, sleutel, 0)
         If avalue = "0" Then
             RP = New cls_ReportPrinter
             avalue = "" & RP.FooterMargin
@@ -176,7 +176,7 @@ Public Class frm_Configuratie
         sectie = "Printing"
         sleutel = "MaxDetailRows"
         omschr = "Aantal afdrukregels in detail"
-        avalue = Config.GetInteger(sectie, sleutel, CInt("0"))
+        avalue = Config.GetInteger(sectie, sleutel, 0)
         If avalue = "0" Then
             RP = New cls_ReportPrinter
             avalue = "" & RP.MaxDetailRows
