@@ -9,7 +9,6 @@ Module mod_FileIO
             ' Do some action or other that may cause an exception
             Using rdr As New IO.StreamReader(FullPath)
                 f = rdr.ReadToEnd
-                rdr.Close()
             End Using
         Catch ex As Exception
             ' Code to run if exception occurs
@@ -26,7 +25,6 @@ Module mod_FileIO
             ' and the close both succeed.
             Using objWriter As New System.IO.StreamWriter(FullPath, False)
                 objWriter.Write(strData)
-                objWriter.Close()
             End Using
             SaveFile = True
         Catch ex As Exception
@@ -41,7 +39,6 @@ Module mod_FileIO
             ' True appends to an existing file and creates it when absent.
             Using objWriter As New System.IO.StreamWriter(FullPath, True)
                 objWriter.Write(strData)
-                objWriter.Close()
             End Using
             AppendFile = True
         Catch ex As Exception
