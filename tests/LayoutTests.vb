@@ -74,7 +74,7 @@ Public Class LayoutTests
     Private Shared FieldAnswer As Action(Of cls_PropertyBox)
 
     Private Shared Sub InDesigner(ByVal Opener As ToolStripItem, ByVal Steps As Action(Of frm_LayoutDesigner))
-        Dim Started As Boolean = False, Done As Boolean = False
+        Dim Started As Boolean = False, Done As Boolean = False, Closed As Boolean = False
         Ui.DialogHandler = Sub(f)
                                If TypeOf f Is frm_LayoutDesignerFieldAdd AndAlso FieldAnswer IsNot Nothing Then
                                    Dim Answer = FieldAnswer
@@ -84,7 +84,7 @@ Public Class LayoutTests
                                                      CType(f, frm_LayoutDesignerFieldAdd).pbox_NewField.tool_OK.PerformClick()
                                                  End Sub)
                                ElseIf TypeOf f Is frm_LayoutDesigner Then
-                                   If Done Then f.Close()
+                                   If Done AndAlso Not Closed Then Closed = True : Ui.OutsideDoEvents(AddressOf f.Close)
                                    If Started OrElse CType(f, frm_LayoutDesigner).pnlDoorman.Visible Then Exit Sub ' Shown hides it last
                                    Started = True
                                    f.BeginInvoke(Sub()

@@ -27,14 +27,14 @@ Public Module Ui
         End SyncLock
         Dim Failure As Exception = Nothing
         Dim Finished As New Threading.ManualResetEvent(False)
-        Host.BeginInvoke(Sub()
-                             Try
-                                 Action()
-                             Catch ex As Exception
-                                 Failure = ex
-                             End Try
-                             Finished.Set()
-                         End Sub)
+        Host.BeginInvoke(Sub() OutsideDoEvents(Sub()
+                                                   Try
+                                                       Action()
+                                                   Catch ex As Exception
+                                                       Failure = ex
+                                                   End Try
+                                                   Finished.Set()
+                                               End Sub))
         ' A dialog left open would stop all tests: after a minute the open dialogs are closed and the test fails.
         Do Until Finished.WaitOne(60000)
             Host.BeginInvoke(Sub()
@@ -48,6 +48,22 @@ Public Module Ui
         If Failure Is Nothing Then Failure = HandlerFailure
         HandlerFailure = Nothing
         If Failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(Failure).Throw()
+    End Sub
+
+    ''' <summary>
+    ''' Runs Action from the host's own loop, not inside the program's DoEvents (a nutrient refresh that the last test
+    ''' left running): a dialog that closes there loses its modal loop, which then never ends.
+    ''' </summary>
+    Public Sub OutsideDoEvents(ByVal Action As Action)
+        Dim InDoEvents = Function() New StackTrace().GetFrames().Any(Function(f) f.GetMethod.Name = "DoEvents")
+        If Not InDoEvents() Then Action() : Return
+        Dim Later As New Timer With {.Interval = 50}
+        AddHandler Later.Tick, Sub()
+                                   If InDoEvents() Then Return
+                                   Later.Dispose()
+                                   Action()
+                               End Sub
+        Later.Start()
     End Sub
 
     Private Sub MessageLoop()
