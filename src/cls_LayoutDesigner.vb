@@ -453,13 +453,13 @@ Public Class cls_LayoutDesigner
         If Not bRawHTML Then
             HtmlCreated = HtmlCreated & "Version:0.9" & vbCrLf
             ' The clipboard HTML format needs this header with the start and end offsets of the
-            ' document and the fragment. The placeholders are five characters wide and are later
-            ' replaced by five-digit numbers. The length of the text therefore does not change,
+            ' document and the fragment. The placeholders are ten characters wide and are later
+            ' replaced by ten-digit numbers. The length of the text therefore does not change,
             ' and offsets measured before the replacement remain valid.
-            HtmlCreated = HtmlCreated & "StartHTML:@@@@@" & vbCrLf
-            HtmlCreated = HtmlCreated & "EndHTML:#####" & vbCrLf
-            HtmlCreated = HtmlCreated & "StartFragment:$$$$$" & vbCrLf
-            HtmlCreated = HtmlCreated & "EndFragment:&&&&&" & vbCrLf
+            HtmlCreated = HtmlCreated & "StartHTML:@@@@@@@@@@" & vbCrLf
+            HtmlCreated = HtmlCreated & "EndHTML:##########" & vbCrLf
+            HtmlCreated = HtmlCreated & "StartFragment:$$$$$$$$$$" & vbCrLf
+            HtmlCreated = HtmlCreated & "EndFragment:&&&&&&&&&&" & vbCrLf
             ' StartHTML is the length of the header, which is also the zero-based position where
             ' "<HTML>" begins.
             StartHTML = HtmlCreated.Length
@@ -1645,6 +1645,10 @@ Public Class cls_LayoutDesigner
                             ' other value would break this test.
                             If Not TR_Source_Index And Not ErrorOccured Then
                                 'ADD SOURCE tag row 
+                                ' A linked cell with no detail line shows &nbsp;, as a buffer that has run out.
+                                For Pointer = 1 To 100
+                                    TRLastStrToReplcate = Replace(TRLastStrToReplcate, "@merge(" & Pointer & ")", "&nbsp;")
+                                Next Pointer
 
                                 ErrorInf = ""
                                 If strSelection <> "" Then
@@ -1711,10 +1715,10 @@ Public Class cls_LayoutDesigner
             Dim GetHTMLEnd As Integer = Encoding.UTF8.GetByteCount(HtmlCreated)
 
             'Write Offset values
-            HtmlCreated = Replace(HtmlCreated, "@@@@@", Format(StartHTML, "00000"))
-            HtmlCreated = Replace(HtmlCreated, "#####", Format(GetHTMLEnd, "00000"))
-            HtmlCreated = Replace(HtmlCreated, "$$$$$", Format(StartFragment, "00000"))
-            HtmlCreated = Replace(HtmlCreated, "&&&&&", Format(GetFragmentEnd, "00000"))
+            HtmlCreated = Replace(HtmlCreated, "@@@@@@@@@@", Format(StartHTML, "0000000000"))
+            HtmlCreated = Replace(HtmlCreated, "##########", Format(GetHTMLEnd, "0000000000"))
+            HtmlCreated = Replace(HtmlCreated, "$$$$$$$$$$", Format(StartFragment, "0000000000"))
+            HtmlCreated = Replace(HtmlCreated, "&&&&&&&&&&", Format(GetFragmentEnd, "0000000000"))
         Else
             HtmlCreated = HtmlCreated & "</BODY></HTML>"
         End If
@@ -2212,15 +2216,17 @@ Public Class cls_LayoutDesigner
                         Case "Min"
                             GetCols(i, 1) = CStr(InMem_Samenstelling(iRowPtr).Min)
                             If GetCols(i, 1) = "" Then GetCols(i, 1) = "0"
+                            GetCols(i, 1) = Replace(GetCols(i, 1), ",", ".")
                         Case "Actief1"
                             GetCols(i, 1) = CStr(InMem_Samenstelling(iRowPtr).UseMin)
-                            If GetCols(i, 1) = "" Then GetCols(i, 1) = "0" Else GetCols(i, 1) = "-1"
+                            If GetCols(i, 1) = "False" Then GetCols(i, 1) = "0" Else GetCols(i, 1) = "-1"
                         Case "Max"
                             GetCols(i, 1) = CStr(InMem_Samenstelling(iRowPtr).Max)
                             If GetCols(i, 1) = "" Then GetCols(i, 1) = "0"
+                            GetCols(i, 1) = Replace(GetCols(i, 1), ",", ".")
                         Case "Actief2"
                             GetCols(i, 1) = CStr(InMem_Samenstelling(iRowPtr).UseMax)
-                            If GetCols(i, 1) = "" Then GetCols(i, 1) = "0" Else GetCols(i, 1) = "-1"
+                            If GetCols(i, 1) = "False" Then GetCols(i, 1) = "0" Else GetCols(i, 1) = "-1"
                         Case "St"
                             GetCols(i, 1) = CStr(InMem_Samenstelling(iRowPtr).Aantal)
                             ' VBScript number literals use a point, so a decimal comma is
@@ -2264,13 +2270,13 @@ Public Class cls_LayoutDesigner
                             GetCols(i, 1) = Replace(GetCols(i, 1), ",", ".")
                         Case "Actief1"
                             GetCols(i, 1) = CStr(InMem_Rekenregels(iRowPtr).UseMin)
-                            If GetCols(i, 1) = "" Then GetCols(i, 1) = "0" Else GetCols(i, 1) = "-1"
+                            If GetCols(i, 1) = "False" Then GetCols(i, 1) = "0" Else GetCols(i, 1) = "-1"
                         Case "Max"
                             GetCols(i, 1) = CStr(InMem_Rekenregels(iRowPtr).Max)
                             GetCols(i, 1) = Replace(GetCols(i, 1), ",", ".")
                         Case "Actief2"
                             GetCols(i, 1) = CStr(InMem_Rekenregels(iRowPtr).UseMax)
-                            If GetCols(i, 1) = "" Then GetCols(i, 1) = "0" Else GetCols(i, 1) = "-1"
+                            If GetCols(i, 1) = "False" Then GetCols(i, 1) = "0" Else GetCols(i, 1) = "-1"
                         Case "HvAna"
                             GetCols(i, 1) = CStr(InMem_Rekenregels(iRowPtr).HvAna)
                             GetCols(i, 1) = Replace(GetCols(i, 1), ",", ".")
@@ -2422,7 +2428,8 @@ Public Class cls_LayoutDesigner
             'Process one TD field
             'read the metadata of this cell 
             '************************************************************************
-            LeftDeli(sStr, " ")
+            ' Only CELL and LINKCELL comments declare a variable; a DUPCELL has no SubItem.
+            If LeftDeli(sStr, " ") = "DUPCELL" Then Continue Do
             Do While sStr <> ""
                 Dim selector = Trim(LeftDeli(sStr, "="))
                 tag = LeftDeli(sStr, ";")

@@ -2131,7 +2131,7 @@ Public Class cls_PropertyBox
             Case PropertyBoxType.LayoutDefintionFiles
                 Dim PropertyIndex As Integer = LvProperties.SelectedIndices(0)
                 Dim ColumnIndexPosition As Integer = LvProperties.GetEditBoxSubItemIndex()
-                Dim ObjectIndex As Integer = lvObj.SelectedIndices(0) + 1
+                Dim ObjectIndex As Integer = If(lvObj.SelectedIndices.Count > 0, lvObj.SelectedIndices(0), 0) + 1
                 Dim LayoutDesigner As New cls_LayoutDesigner
                 Dim LayoutGlobal As Struc_LayoutGlobal = LayoutDesigner.LayoutGlobalGet()
                 Dim sValue As String = LvProperties.Items(PropertyIndex).SubItems(ColumnIndexPosition).Text

@@ -261,9 +261,8 @@ Public Class frm_Rekenregels_Wijzigen
     End Function
     ''' <summary>
     ''' Writes back only Min, UseMin, Max and UseMax; the other rows are never saved. CDbl parses
-    ''' with the current culture, so an empty or non-numeric Min or Max cell raises
-    ''' InvalidCastException out of this method. If Max fails to parse, Min has already been
-    ''' written.
+    ''' with the current culture; Calculeren has already set an empty or non-numeric Min or Max
+    ''' cell to 0.
     ''' </summary>
     Public Sub SaveRecordRekenregel()
         For i = 1 To gint_Rekenregels_LaatsteRecord
@@ -287,6 +286,10 @@ Public Class frm_Rekenregels_Wijzigen
     ''' as SaveRecordRekenregel, so the shown text matches what will be saved.
     ''' </summary>
     Public Sub Calculeren()
+        ' An empty Min or Max, or text that is no number, becomes 0, as an empty cell in the rules list.
+        For Each iRow As Integer In {2, 4}
+            If Not IsNumeric(Me.Lv_Rekenregels_Vertical.Items(iRow).SubItems(2).Text) Then Me.Lv_Rekenregels_Vertical.Items(iRow).SubItems(2).Text = "0"
+        Next
         If UCase(VB.Left(Me.Lv_Rekenregels_Vertical.Items(3).SubItems(2).Text, 1)) = "J" Then
             Me.Lv_Rekenregels_Vertical.Items(3).SubItems(2).Text = "Ja"
         Else

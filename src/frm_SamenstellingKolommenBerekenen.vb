@@ -645,10 +645,10 @@ Public Class frm_SamenstellingKolommenBerekenen
 
                 tmpProdNr = uctl_lv_results.Items(i).SubItems(1).Text
                 Try
-                    ' An empty or unreadable output value is applied as 0.
+                    ' A row without a calculated output value keeps its values.
                     tmpNieuwAantal = CDbl(uctl_lv_results.Items(i).SubItems(5).Text)
                 Catch ex As Exception
-                    tmpNieuwAantal = 0
+                    Continue For
                 End Try
 
                 For j = 0 To frm_Start.uctl_lv_Samenstelling.Items.Count - 1

@@ -28,15 +28,14 @@ Partial Public Class frm_Start
 
         Select Case CopyPasteAction
             Case CopyPasteActions.Samenstelling
-                ' The placeholders are exactly five characters wide, the same as the "00000"
+                ' The placeholders are exactly ten characters wide, the same as the "0000000000"
                 ' numbers that replace them, so the byte offsets measured below stay valid after
-                ' replacement. An offset above 99999 would come out longer and shift everything
-                ' after it.
+                ' replacement.
                 strHTML &= "Version:0.9" & vbCrLf
-                strHTML &= "StartHTML:@@@@@" & vbCrLf
-                strHTML &= "EndHTML:#####" & vbCrLf
-                strHTML &= "StartFragment:$$$$$" & vbCrLf
-                strHTML &= "EndFragment:&&&&&" & vbCrLf
+                strHTML &= "StartHTML:@@@@@@@@@@" & vbCrLf
+                strHTML &= "EndHTML:##########" & vbCrLf
+                strHTML &= "StartFragment:$$$$$$$$$$" & vbCrLf
+                strHTML &= "EndFragment:&&&&&&&&&&" & vbCrLf
 
                 ' Offsets are UTF-8 byte counts, not character counts, because the header values
                 ' are byte positions into the UTF-8 stream written below.
@@ -108,10 +107,10 @@ Partial Public Class frm_Start
 
                 ' Replacement runs only after every offset is measured, because the placeholders
                 ' hold the offset positions until then.
-                strHTML = Replace(strHTML, "@@@@@", Format(iStartHTML, "00000"), 1, -1)
-                strHTML = Replace(strHTML, "#####", Format(iEndHTML, "00000"), 1, -1)
-                strHTML = Replace(strHTML, "$$$$$", Format(iStartFragment, "00000"), 1, -1)
-                strHTML = Replace(strHTML, "&&&&&", Format(iEndFragment, "00000"), 1, -1)
+                strHTML = Replace(strHTML, "@@@@@@@@@@", Format(iStartHTML, "0000000000"), 1, -1)
+                strHTML = Replace(strHTML, "##########", Format(iEndHTML, "0000000000"), 1, -1)
+                strHTML = Replace(strHTML, "$$$$$$$$$$", Format(iStartFragment, "0000000000"), 1, -1)
+                strHTML = Replace(strHTML, "&&&&&&&&&&", Format(iEndFragment, "0000000000"), 1, -1)
 
             ' For this action all three strings stay empty, so an empty value is put on the
             ' clipboard.

@@ -188,10 +188,12 @@ Opnieuw:
                                             SamenvoegenStr6 &
                                             SamenvoegenStr8
                     Dim ErrMsg As String = ""
-                    ' A failed save only shows ErrMsg. The label and the Gewijzigd flag below are
-                    ' still updated.
+                    ' A failed save shows ErrMsg and counts as cancelled; the label and the
+                    ' Gewijzigd flag stay as they were.
                     If SaveFile(WerkBlad_File, Werkblad.BestandNaam, ErrMsg) = False Then
                         MsgBox(ErrMsg, MsgBoxStyle.OkOnly, "Bewaren")
+                        bCanceled = True
+                        Exit Sub
                     End If
                     lblBestandNaam.Text = Werkblad.BestandNaam
                 Else
@@ -298,22 +300,33 @@ Opnieuw:
                     Dim ErrMsg As String = ""
                     If SaveFile(EncryptedText, Werkblad.BestandNaam, ErrMsg) = False Then
                         MsgBox(ErrMsg, MsgBoxStyle.OkOnly, "Bewaren")
+                        bCanceled = True
+                        Exit Sub
                     End If
                     lblBestandNaam.Text = Werkblad.BestandNaam
                 Else
-                    ' Unlike the .slw case there is no retry here. Execution continues to the end
-                    ' of the method.
+                    ' Unlike the .slw case there is no retry here. Nothing is saved, so the save
+                    ' counts as cancelled and the worksheet stays marked as changed.
                     GSub_Mod_FileFilterErr("uitvoer", "Uitvoeren")
+                    bCanceled = True
+                    Exit Sub
                 End If
             Case ("slsx")
-
+                ' No save is written for this format yet.
+                GSub_Mod_FileFilterErr("uitvoer", "Uitvoeren")
+                bCanceled = True
+                Exit Sub
             Case ("slrx")
-
+                GSub_Mod_FileFilterErr("uitvoer", "Uitvoeren")
+                bCanceled = True
+                Exit Sub
             Case Else
                 ' Any extension not listed ends here without saving.
                 GSub_Mod_FileFilterErr("uitvoer", "Uitvoeren")
+                bCanceled = True
+                Exit Sub
         End Select
-        ' Runs after every case of the Select, including the ones that only show an error.
+        ' Reached only after a save that was written.
         Werkblad.Gewijzigd = False
     End Sub
 
@@ -372,9 +385,9 @@ Opnieuw:
                 End If
             End If
             If pk = MsgBoxResult.Cancel Then Exit Sub
+            ' Answered here; after a cancelled or failed save the Closing handler asks again.
+            If pk = MsgBoxResult.No Then Werkblad.Gewijzigd = False
         End If
-        ' Reached after both Yes and No, so the form closes without the changed flag set.
-        Werkblad.Gewijzigd = False
         Me.Close()
     End Sub
 

@@ -348,6 +348,8 @@ Partial Public Class frm_Start
                 End If
             End If
             If Antwoord = MsgBoxResult.Cancel Then Exit Sub
+            ' A cancelled or failed save leaves the worksheet marked as changed, and it is kept.
+            If Antwoord = MsgBoxResult.Yes And Werkblad.Gewijzigd = True Then Exit Sub
         End If
 
         'disable repaint, disable resort
@@ -512,6 +514,7 @@ Partial Public Class frm_Start
                 End If
             End If
             If Antwoord = MsgBoxResult.Cancel Then Exit Sub
+            If Antwoord = MsgBoxResult.Yes And Werkblad.Gewijzigd = True Then Exit Sub
         End If
         ' The cache key is dropped before loading, so the repopulate started below does not reuse
         ' values from the previous worksheet.

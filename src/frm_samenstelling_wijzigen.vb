@@ -377,9 +377,13 @@ Public Class frm_Samenstelling_Wijzigen
         End If
 
 
-        ' Text is converted to Double by Visual Basic rules under the current culture, so an empty
-        ' or non-numeric count or quantity throws here. Example: St 3 and HvUsr 50 give HvUsrT
-        ' 150.
+        ' An empty count, quantity, Min or Max, or text that is no number, becomes 0, as an empty
+        ' cell in the main list; SaveRecordSamenstelling reads these cells as numbers.
+        For Each iRow As Integer In {3, 4, 6, 8}
+            If Not IsNumeric(Lv_Samenstelling_Vertical.Items(iRow).SubItems(2).Text) Then Lv_Samenstelling_Vertical.Items(iRow).SubItems(2).Text = "0"
+        Next
+        ' Text is converted to Double by Visual Basic rules under the current culture. Example: St
+        ' 3 and HvUsr 50 give HvUsrT 150.
         Dim dblAantal As Double = Lv_Samenstelling_Vertical.Items(3).SubItems(2).Text
         Dim dblHvIngevoerd As Double = Lv_Samenstelling_Vertical.Items(4).SubItems(2).Text
         Lv_Samenstelling_Vertical.Items(5).SubItems(2).Text = dblAantal * dblHvIngevoerd

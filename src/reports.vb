@@ -2030,6 +2030,9 @@ Public Module mod_common
                     InMem_Rekenregels(ii).Min = InMem_Rekenregels(ii + 1).Min
                     InMem_Rekenregels(ii).Max = InMem_Rekenregels(ii + 1).Max
                     InMem_Rekenregels(ii).Eenheid = InMem_Rekenregels(ii + 1).Eenheid
+                    InMem_Rekenregels(ii).HvAna = InMem_Rekenregels(ii + 1).HvAna
+                    InMem_Rekenregels(ii).HvUsrT = InMem_Rekenregels(ii + 1).HvUsrT
+                    InMem_Rekenregels(ii).HvOptT = InMem_Rekenregels(ii + 1).HvOptT
                 Next
                 gint_Rekenregels_LaatsteRecord = gint_Rekenregels_LaatsteRecord - 1
                 Exit For

@@ -107,6 +107,15 @@ Public Class CompositionTests
                    ' HvUsrOptT keeps its value; the unit belongs in the Eenheid row
                    Assert.Equal("0", TORVIBEX.My.MyProject.Forms.frm_Samenstelling_Wijzigen.Lv_Samenstelling_Vertical.Items(11).SubItems(2).Text)
                    Assert.Equal(15.0, Total("PROT"), 5)
+                   ' A cleared count is saved as 0; the quantity stays.
+                   WithDialog(Sub(d)
+                                  Dim lv = CType(d, frm_Samenstelling_Wijzigen).Lv_Samenstelling_Vertical
+                                  lv.ItemSelectAndFocus(3)
+                                  lv.ActivateEditMode(2)
+                                  lv.Controls.OfType(Of TextBox).First.Text = ""
+                                  Jobs.Press(lv, Keys.Control Or Keys.S)
+                              End Sub, Sub() Jobs.Press(f.uctl_lv_Samenstelling, Keys.Enter))
+                   Assert.Equal({0.0, 150.0}, {InMem_Samenstelling(1).Aantal, InMem_Samenstelling(1).HoeveelheidIngesteld})
                End Sub)
     End Sub
 
@@ -203,6 +212,13 @@ Public Class CompositionTests
                    f.tool_Samenstelling_SelecteerAlles.PerformClick()
                    ' PROT: 200 g x 10 / 100 + 600 g x 25 / 100
                    Assert.Equal(170.0, Total("PROT"), 5)
+                   ' Toepassen before any calculation leaves the counts as they are.
+                   WithDialog(Sub(d)
+                                  Dim k = CType(d, frm_SamenstellingKolommenBerekenen)
+                                  k.tabc_math.SelectedIndex = 3
+                                  Yes(Sub() k.btnDoorvoeren.PerformClick())
+                              End Sub, Sub() f.tool_recalc_minmax.PerformClick())
+                   Assert.Equal({1.0, 1.0}, {InMem_Samenstelling(1).Aantal, InMem_Samenstelling(2).Aantal})
                End Sub)
     End Sub
 
@@ -274,6 +290,14 @@ Public Class CompositionTests
                    Assert.True(Werkblad.Gewijzigd)
                    f.tool_down_movedn.PerformClick()
                    Assert.Equal("FAT", InMem_Rekenregels(2).NutrientCode)
+                   ' The rule after a deleted one keeps its own amounts (as a loaded worksheet gives them).
+                   InMem_Rekenregels(1).HvUsrT = 5
+                   InMem_Rekenregels(2).HvUsrT = 7
+                   lv.SelectedItems.Clear()
+                   lv.Items(0).Selected = True
+                   Yes(Sub() f.tool_Optimalisatie_Verwijderen.PerformClick())
+                   Assert.Equal({"FAT"}, Codes(lv))
+                   Assert.Equal("7.00", lv.Items(0).SubItems(LvCols.Rekenregels_HvUsrT).Text)
                    f.tool_Optimalisatie_Selecteer_Alles.PerformClick()
                    Yes(Sub() f.tool_Optimalisatie_Verwijderen.PerformClick())
                    Assert.Equal(0, lv.Items.Count)
@@ -313,6 +337,14 @@ Public Class CompositionTests
                    Assert.Equal({True, False}, {InMem_Rekenregels(1).UseMin, InMem_Rekenregels(1).UseMax})
                    Assert.Equal("Ja", f.uctl_lv_Rekenregels.Items(0).SubItems(LvCols.Rekenregels_UseMin).Text)
                    Assert.True(Werkblad.Gewijzigd)
+                   ' A cleared Min is saved as 0; Max stays.
+                   WithDialog(Sub(d)
+                                  Dim lv = CType(d, frm_Rekenregels_Wijzigen).Lv_Rekenregels_Vertical
+                                  lv.ActivateEditMode(2)
+                                  lv.Controls.OfType(Of TextBox).First.Text = ""
+                                  Jobs.Press(lv, Keys.Control Or Keys.S)
+                              End Sub, Sub() Jobs.Press(f.uctl_lv_Rekenregels, Keys.Enter))
+                   Assert.Equal({0.0, 600.0}, {InMem_Rekenregels(1).Min, InMem_Rekenregels(1).Max})
                    WithDialog(Sub(d) Yes(Sub() CType(d, frm_Rekenregels_Wijzigen).tool_Verwijderen.PerformClick()),
                               Sub() f.tool_Optimalisatie_Wijzigen.PerformClick())
                    Assert.Equal(0, gint_Rekenregels_LaatsteRecord)

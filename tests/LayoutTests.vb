@@ -25,9 +25,13 @@ Public Class LayoutTests
 
     ' A layout on the composition copied as the designer's clipboard button does.
     Private Shared Function CopyWithLayout(ByVal Selection As String, ByVal ParamArray Columns() As Struc_LayoutColumn) As String
+        Return CopyWithLayout(New Struc_LayoutGlobal With {.BasisTabel = "Samenstelling", .SelectieExpressie = Selection}, Columns)
+    End Function
+
+    Private Shared Function CopyWithLayout(ByVal Globaal As Struc_LayoutGlobal, ByVal ParamArray Columns() As Struc_LayoutColumn) As String
         Dim Lay As New cls_LayoutDesigner
         Lay.LayoutColumnsClear()
-        Lay.LayoutGlobalSet(New Struc_LayoutGlobal With {.BasisTabel = "Samenstelling", .SelectieExpressie = Selection})
+        Lay.LayoutGlobalSet(Globaal)
         For Each Column In Columns
             Lay.LayoutFieldAdd(Column)
         Next
@@ -38,6 +42,10 @@ Public Class LayoutTests
         Return New Struc_LayoutColumn With {.Veldnaam = Name}
     End Function
 
+    Private Shared Function LinkedValues(ByVal Html As String) As String()
+        Return Text.RegularExpressions.Regex.Matches(Html, "LINKCELL [^>]*>([^<]*)</TD>").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value).ToArray
+    End Function
+
     <Fact>
     Public Sub SelectionExpressionKeepsTheRowOverItsTotalAndDropsTheOther()
         Ui.Run(Sub()
@@ -46,6 +54,9 @@ Public Class LayoutTests
                    Assert.Equal(1, DataRows(Html))
                    Assert.Contains(">Volkorenbrood</TD>", Html)
                    Assert.DoesNotContain("Ei gekookt", Html)
+                   ' A duplicate of the description before the total declares no variable of its own.
+                   Html = CopyWithLayout("HvUsrT > 10", New Struc_LayoutColumn With {.Veldnaam = "@Naam", .DuplicaatVanVeld = "Omschrijving"}, Field("HvUsrT"))
+                   Assert.Equal(2, DataRows(Html))
                End Sub)
     End Sub
 
@@ -55,7 +66,58 @@ Public Class LayoutTests
                    TwoRowsAndTwoRules()
                    Dim Html = CopyWithLayout("", Field("Omschrijving"), New Struc_LayoutColumn With {.Veldnaam = "@Eiwit", .LinkMetTabel = "Nutriënten", .LinkMetVeld = "HvUsrT", .LinkExpressie = "NutrientCode = ""PROT"""})
                    ' PROT: 200 g x 10 / 100 and 50 g x 6 / 50; the NA lines (800, 70) are left out.
-                   Assert.Equal({"20.00", "6.00"}, Text.RegularExpressions.Regex.Matches(Html, "LINKCELL [^>]*>([^<]*)</TD>").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value))
+                   Assert.Equal({"20.00", "6.00"}, LinkedValues(Html))
+               End Sub)
+    End Sub
+
+    ' Actief1 is the rule's Min switch: with it off for every rule the linked cells stay empty, not the template's
+    ' markers; switched on for PROT, its lines come back.
+    <Fact>
+    Public Sub LinkExpressionOnTheRulesMinSwitch()
+        Ui.Run(Sub()
+                   TwoRowsAndTwoRules()
+                   Dim Eiwit = New Struc_LayoutColumn With {.Veldnaam = "@Eiwit", .LinkMetTabel = "Nutriënten", .LinkMetVeld = "HvUsrT", .LinkExpressie = "Actief1"}
+                   Dim Html = CopyWithLayout("", Field("Omschrijving"), Eiwit)
+                   Assert.Equal(2, DataRows(Html))
+                   Assert.Empty(LinkedValues(Html))
+                   Assert.DoesNotContain("@merge", Html)
+                   InMem_Rekenregels(1).UseMin = True
+                   Assert.Equal({"20.00", "6.00"}, LinkedValues(CopyWithLayout("", Field("Omschrijving"), Eiwit)))
+               End Sub)
+    End Sub
+
+    ' On the rules, linked to the composition: the composition's Min switch and a decimal Min, under a culture with
+    ' a decimal comma, reach the link expression.
+    <Fact>
+    Public Sub LinkFromTheRulesOnTheCompositionsMinSwitchAndADecimalMin()
+        Ui.Run(Sub()
+                   TwoRowsAndTwoRules()
+                   InMem_Samenstelling(1).Min = 1.5
+                   InMem_Samenstelling(1).UseMin = True
+                   InMem_Samenstelling(2).Min = 1.5
+                   Dim Culture = Threading.Thread.CurrentThread.CurrentCulture
+                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("nl-NL")
+                   Dim Html As String
+                   Try
+                       Html = CopyWithLayout(New Struc_LayoutGlobal With {.BasisTabel = "Nutriënten"}, Field("Omschrijving"),
+                                             New Struc_LayoutColumn With {.Veldnaam = "@Product", .LinkMetTabel = "Samenstelling", .LinkMetVeld = "ProductCode", .LinkExpressie = "Actief1 And Min > 1"})
+                   Finally
+                       Threading.Thread.CurrentThread.CurrentCulture = Culture
+                   End Try
+                   Assert.Equal({"101", "101"}, LinkedValues(Html))
+               End Sub)
+    End Sub
+
+    ' Past 99999 bytes (a long title here) the clipboard header's offsets still count the whole text.
+    <Fact>
+    Public Sub ClipboardOffsetsOfAnHtmlCopyOverAHundredThousandBytes()
+        Ui.Run(Sub()
+                   TwoRowsAndTwoRules()
+                   Dim Html = CopyWithLayout(New Struc_LayoutGlobal With {.BasisTabel = "Samenstelling", .Titel = New String("x"c, 100000)}, Field("Omschrijving"))
+                   Dim Offset = Function(Name As String) CInt(Text.RegularExpressions.Regex.Match(Html, Name & ":(\d+)").Groups(1).Value)
+                   Assert.Equal(Text.Encoding.UTF8.GetByteCount(Html), Offset("EndHTML"))
+                   Assert.Equal("<HTML>", Html.Substring(Offset("StartHTML"), 6))
+                   Assert.EndsWith("</TABLE>", Html.Substring(0, Offset("EndFragment")).TrimEnd())
                End Sub)
     End Sub
 
@@ -106,6 +168,25 @@ Public Class LayoutTests
         Box.LvProperties.ItemSelectAndFocus(Row)
         Box.lvListSelector.ItemSelectAndFocus(Box.lvListSelector.Items.Cast(Of ListViewItem).First(Function(i) i.SubItems(1).Text = Value).Index)
         Jobs.Press(Box.lvListSelector, Keys.Enter)
+    End Sub
+
+    <Fact>
+    Public Sub LayoutTitleTypedWithNoLayoutFileRowSelected()
+        Ui.Run(Sub()
+                   Dim Titel As String = Nothing
+                   InDesigner(TORVIBEX.My.MyProject.Forms.frm_Start.tool_lay,
+                              Sub(d)
+                                  d.dlgFolder.SelectedPath = IO.Directory.CreateDirectory("layouts-titel").FullName
+                                  d.pbox_LayoutFiles.tool_Folder.PerformClick()
+                                  d.pbox_LayoutFiles.tool_Add.PerformClick()
+                                  d.pbox_LayoutFiles.lvObj.SelectedIndices.Clear()
+                                  d.pbox_LayoutFiles.LvProperties.ItemSelectAndFocus(3)
+                                  Jobs.TypeInCell(d.pbox_LayoutFiles.LvProperties, 2, "Lunch")
+                                  Titel = New cls_LayoutDesigner().LayoutGlobalGet.Titel
+                                  d.pbox_LayoutFiles.tool_Save.PerformClick()
+                              End Sub)
+                   Assert.Equal("Lunch", Titel)
+               End Sub)
     End Sub
 
     <Fact>

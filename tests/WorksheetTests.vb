@@ -58,6 +58,31 @@ Public Class WorksheetTests
                End Sub)
     End Sub
 
+    ' A save that writes nothing (a folder that isn't there, an extension without a format) counts as cancelled and
+    ' keeps the worksheet marked as changed; leaving by the menu with Yes and a cancelled file dialog keeps the
+    ' window open.
+    <Fact>
+    Public Sub ASaveThatWritesNothingKeepsTheWorksheetChanged()
+        Ui.Run(Sub()
+                   Dim f = TORVIBEX.My.MyProject.Forms.frm_Start
+                   Jobs.NewWorksheet()
+                   Jobs.AddProduct("104")
+                   Dim Label = f.lblBestandNaam.Text
+                   For Each Bestand In {IO.Path.Combine("geen-map", "appel.slwx"), "appel.txt"}
+                       Dim Geannuleerd As Boolean = False
+                       Werkblad.Gewijzigd = True
+                       f.BewarenWerkblad(Bestand, False, Geannuleerd)
+                       Assert.True(Geannuleerd AndAlso Werkblad.Gewijzigd, Bestand)
+                       Assert.Equal(Label, f.lblBestandNaam.Text)
+                   Next
+                   ' No file name yet: Yes opens the file dialog, which is cancelled.
+                   Werkblad.BestandNaam = ""
+                   Ui.Answer = "Yes"
+                   f.cmi_Aflsuiten.PerformClick()
+                   Assert.True(f.Visible AndAlso Werkblad.Gewijzigd)
+               End Sub)
+    End Sub
+
     ''' <summary>Loads a copy of the sample .slw after New; returns its path.</summary>
     Private Shared Function LoadSample() As String
         Jobs.NewWorksheet()
