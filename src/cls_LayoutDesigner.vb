@@ -1641,8 +1641,8 @@ Public Class cls_LayoutDesigner
 
                             ' TR_Source_Index is 0 before any detail pass and -1 after one. Not on
                             ' these Integer values gives -1 and 0 respectively, so the template
-                            ' row is added unchanged only when no detail line was produced. Any
-                            ' other value would break this test.
+                            ' row is added, with its markers emptied, only when no detail line was
+                            ' produced. Any other value would break this test.
                             If Not TR_Source_Index And Not ErrorOccured Then
                                 'ADD SOURCE tag row 
                                 ' A linked cell with no detail line shows &nbsp;, as a buffer that has run out.
